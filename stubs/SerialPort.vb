@@ -1,0 +1,99 @@
+' Stand-in for the serial port under Mono (see README, Stand-ins). Mono's SerialPort cannot open
+' a pseudo-terminal (its modem-line ioctl fails) and never raises DataReceived. This class keeps
+' the framework SerialPort's settings and port list, reads and writes the port's path as a file,
+' and raises DataReceived, once for each line, from a thread that reads the port as data arrives.
+Imports System.IO
+Imports System.IO.Ports
+Imports System.Text
+Imports System.Threading
+
+Public Class SerialPort
+    Inherits System.IO.Ports.SerialPort
+
+    Private PortIn As FileStream
+    Private PortOut As FileStream
+    Private ReadOnly Received As New StringBuilder
+
+    Public Shadows Event DataReceived As SerialDataReceivedEventHandler
+
+    Public Shadows ReadOnly Property IsOpen As Boolean
+        Get
+            Return PortOut IsNot Nothing
+        End Get
+    End Property
+
+    Public Shadows Sub Open()
+        If IsOpen Then Throw New InvalidOperationException("The port is already open.")
+        PortIn = New FileStream(PortName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
+        PortOut = New FileStream(PortName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
+        SyncLock Received
+            Received.Clear()
+        End SyncLock
+        Dim Reader As New Thread(AddressOf ReadFromPort)
+        Reader.IsBackground = True
+        Reader.Start(PortIn)
+    End Sub
+
+    Public Shadows Sub Close()
+        If Not IsOpen Then Return
+        PortOut.Close()
+        PortOut = Nothing
+        PortIn.Close()
+        PortIn = Nothing
+    End Sub
+
+    Public Shadows Sub Write(ByVal text As String)
+        If Not IsOpen Then Throw New InvalidOperationException("The port is closed.")
+        Dim Bytes As Byte() = Encoding.GetBytes(text)
+        PortOut.Write(Bytes, 0, Bytes.Length)
+        PortOut.Flush()
+    End Sub
+
+    Public Shadows Function ReadExisting() As String
+        SyncLock Received
+            Dim Text As String = Received.ToString()
+            Received.Clear()
+            Return Text
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' Blocks until a whole line has arrived (or ReadTimeout runs out) and returns it without
+    ''' the NewLine.
+    ''' </summary>
+    Public Shadows Function ReadLine() As String
+        SyncLock Received
+            Do
+                Dim Text As String = Received.ToString()
+                Dim LineEnd As Integer = Text.IndexOf(NewLine)
+                If LineEnd >= 0 Then
+                    Received.Remove(0, LineEnd + NewLine.Length)
+                    Return Text.Substring(0, LineEnd)
+                End If
+                If Not Monitor.Wait(Received, ReadTimeout) Then Throw New TimeoutException()
+            Loop
+        End SyncLock
+    End Function
+
+    Private Sub ReadFromPort(ByVal state As Object)
+        Dim Source As FileStream = CType(state, FileStream)
+        Dim Buffer(255) As Byte
+        Try
+            Do
+                Dim Count As Integer = Source.Read(Buffer, 0, Buffer.Length)
+                ' End of file (a port that never answers) or a port closed meanwhile ends it.
+                If Count <= 0 OrElse Source IsNot PortIn Then Exit Do
+                Dim Text As String = Encoding.GetString(Buffer, 0, Count)
+                SyncLock Received
+                    Received.Append(Text)
+                    Monitor.PulseAll(Received)
+                End SyncLock
+                For Line As Integer = 1 To Text.Split(NewLine.Chars(NewLine.Length - 1)).Length - 1
+                    RaiseEvent DataReceived(Me, Nothing)
+                Next
+            Loop
+        Catch ex As IOException
+        Catch ex As ObjectDisposedException
+        End Try
+    End Sub
+End Class
