@@ -21,7 +21,7 @@ Partial Public Class FrmRentador
         End If
 
         W_SqliteFile = Application.StartupPath & "\Foods.db3"
-        StdDirSqlite = "Data Source=" & W_SqliteFile & ";New=True;Compress=True;Synchronous=Off;Password=YOUR_DB_PASSWORD"
+        StdDirSqlite = "Data Source=" & W_SqliteFile & ";New=True;Compress=True;Synchronous=Off;Password=DB_PASSWORD_PLACEHOLDER"
 
         ChkBxDelay.Checked = False
         ChkBxDelay.Visible = False

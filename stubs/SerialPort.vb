@@ -1,7 +1,7 @@
 ' Stand-in for the serial port under Mono (see README, Stand-ins). Mono's SerialPort cannot open
 ' a pseudo-terminal (its modem-line ioctl fails) and never raises DataReceived. This class keeps
 ' the framework SerialPort's settings and port list, reads and writes the port's path as a file,
-' and raises DataReceived, once for each line, from a thread that reads the port as data arrives.
+' and raises DataReceived from a thread that reads the port as data arrives.
 Imports System.IO
 Imports System.IO.Ports
 Imports System.Text
@@ -83,12 +83,15 @@ Public Class SerialPort
                 Dim Count As Integer = Source.Read(Buffer, 0, Buffer.Length)
                 ' End of file (a port that never answers) or a port closed meanwhile ends it.
                 If Count <= 0 OrElse Source IsNot PortIn Then Exit Do
-                Dim Text As String = Encoding.GetString(Buffer, 0, Count)
+                Dim Lines As Integer
                 SyncLock Received
-                    Received.Append(Text)
+                    Received.Append(Encoding.GetString(Buffer, 0, Count))
                     Monitor.PulseAll(Received)
+                    Lines = Received.ToString().Split(NewLine.Chars(NewLine.Length - 1)).Length - 1
                 End SyncLock
-                For Line As Integer = 1 To Text.Split(NewLine.Chars(NewLine.Length - 1)).Length - 1
+                ' One event for each whole line waiting, as a device's line arrives in several
+                ' pieces: lines that came while no handler was attached are handed on too.
+                For Line As Integer = 1 To Lines
                     RaiseEvent DataReceived(Me, Nothing)
                 Next
             Loop
