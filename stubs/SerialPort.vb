@@ -12,6 +12,7 @@ Public Class SerialPort
 
     Private PortIn As FileStream
     Private PortOut As FileStream
+    Private Reader As Thread
     Private ReadOnly Received As New StringBuilder
 
     Public Shadows Event DataReceived As SerialDataReceivedEventHandler
@@ -29,13 +30,15 @@ Public Class SerialPort
         SyncLock Received
             Received.Clear()
         End SyncLock
-        Dim Reader As New Thread(AddressOf ReadFromPort)
+        Reader = New Thread(AddressOf ReadFromPort)
         Reader.IsBackground = True
         Reader.Start(PortIn)
     End Sub
 
     Public Shadows Sub Close()
         If Not IsOpen Then Return
+        ' A read that waits on the port holds it open until it returns: Abort ends that wait.
+        Reader.Abort()
         PortOut.Close()
         PortOut = Nothing
         PortIn.Close()
