@@ -1,0 +1,152 @@
+Imports System.Data.SQLite
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program's own windows in this process as the program joins them, against the
+''' stand-ins that stubs/start provides. Message boxes are answered and their texts kept; other
+''' dialogs are handed to the test's own steps.
+''' </summary>
+Public Module Run
+    ''' <summary>The texts of the message boxes shown, in order.</summary>
+    Public ReadOnly Shown As New List(Of String)
+    ''' <summary>How message boxes are answered: Yes also stands for OK.</summary>
+    Public Answer As DialogResult = DialogResult.Yes
+    Private ReadOnly Steps As New Dictionary(Of String, Action(Of Form))
+    Private ReadOnly Handled As New HashSet(Of Form)
+    Private ReadOnly Messages As New Resources.ResourceManager("LanroTo.resources", GetType(FrmRentador).Assembly)
+
+    Private Current As FrmRentador
+    Public Const Port As String = "/dev/ttyUSB0"
+    Public ReadOnly Folder As String = Application.StartupPath
+
+    ''' <summary>The program's message text of a key.</summary>
+    Public Function Text(ByVal key As String) As String
+        Return Messages.GetString(key)
+    End Function
+
+    ''' <summary>The next dialog of this type (class name) is handed to these steps.</summary>
+    Public Sub OnDialog(ByVal typeName As String, ByVal dialogSteps As Action(Of Form))
+        Steps(typeName) = dialogSteps
+    End Sub
+
+    ''' <summary>
+    ''' Runs a test on a thread of its own, as the program's single window thread, with a timer
+    ''' that answers the dialogs as they open; the main window and its port are closed after.
+    ''' </summary>
+    Public Sub OnWindowThread(ByVal body As Action)
+        Dim Failure As Exception = Nothing
+        Dim Worker As New Thread(
+            Sub()
+                Shown.Clear()
+                Handled.Clear()
+                Answer = DialogResult.Yes
+                Dim Watch As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler Watch.Tick, AddressOf Answer_Dialogs
+                Watch.Start()
+                Try
+                    body()
+                Catch ex As Exception
+                    Failure = ex
+                Finally
+                    Watch.Stop()
+                    Steps.Clear()
+                    CloseMain()
+                End Try
+            End Sub)
+        Worker.SetApartmentState(ApartmentState.STA)
+        Worker.Start()
+        Worker.Join()
+        If Failure IsNot Nothing Then Throw New Exception(Failure.Message & vbLf & String.Join(vbLf, Shown), Failure)
+    End Sub
+
+    Private Sub Answer_Dialogs(sender As Object, e As EventArgs)
+        For Each Open As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Handled.Contains(Open) OrElse Not Open.Visible Then Continue For
+            Dim Name As String = Open.GetType().Name
+            If Name = "MessageBoxForm" Then
+                Handled.Add(Open)
+                Shown.Add(CStr(Open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Open)))
+                Open.DialogResult = Answer
+            ElseIf Steps.ContainsKey(Name) Then
+                Handled.Add(Open)
+                Dim DialogSteps As Action(Of Form) = Steps(Name)
+                Steps.Remove(Name)
+                DialogSteps(Open)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Starts the main window as the program does: its default instance, shown.</summary>
+    Public Function StartMain() As FrmRentador
+        Current = Global.LanroTo.My.MyProject.Forms.FrmRentador
+        Current.Show()
+        Return Current
+    End Function
+
+    ''' <summary>Closes the main window of this thread and the port it holds.</summary>
+    Public Sub CloseMain()
+        If Current Is Nothing Then Return
+        CType(GetType(FrmRentador).GetField("mySPort", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Current), SerialPort).Close()
+        If Not Current.IsDisposed Then Current.Dispose()
+        Current = Nothing
+    End Sub
+
+    ''' <summary>Pumps the window's events until the condition holds, failing after a time.</summary>
+    Public Sub Until(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 60)
+        Dim Limit As Date = Now.AddSeconds(seconds)
+        While Not condition()
+            If Now > Limit Then Throw New TimeoutException("Condition not met in " & seconds & " s")
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>Sends a command to the device stand-in through the port and returns its reply.</summary>
+    Public Function Device(ByVal command As String) As String
+        Dim Link As New SerialPort With {.PortName = Port}
+        Link.Open()
+        Try
+            Link.Write(command)
+            Return Link.ReadLine()
+        Finally
+            Link.Close()
+        End Try
+    End Function
+
+    ''' <summary>Runs SQL on the program's Foods.db3 and returns the first column of each row.</summary>
+    Public Function Query(ByVal sql As String, ParamArray values() As Object) As List(Of String)
+        Dim Rows As New List(Of String)
+        ' The program leaves readers open; as at its exit, their locks go when they are collected.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Using Connection As New SQLiteConnection("Data Source=" & Folder & "/Foods.db3;Password=DB_PASSWORD_PLACEHOLDER")
+            Connection.Open()
+            Using Command As New SQLiteCommand(sql, Connection)
+                For Index As Integer = 0 To values.Length - 1
+                    Command.Parameters.AddWithValue("@p" & Index, values(Index))
+                Next
+                Using Reader As SQLiteDataReader = Command.ExecuteReader()
+                    While Reader.Read()
+                        If Reader.FieldCount > 0 Then Rows.Add(Convert.ToString(Reader(0)))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return Rows
+    End Function
+
+    ''' <summary>
+    ''' The state after registration with this device, with the licences given written to the
+    ''' device through the port. Returns the device's serial number.
+    ''' </summary>
+    Public Function Registered(ByVal licences As Integer) As String
+        Dim Serial As String = Device("MySN")
+        Query("UPDATE AppTbl SET app_val=@p0 WHERE app_id='user'", "tester")
+        Query("UPDATE AppTbl SET app_val=@p0 WHERE app_id='cpu_id'", Serial)
+        Device("WrtLS04 " & licences)
+        Return Serial
+    End Function
+End Module
