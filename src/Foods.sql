@@ -7,6 +7,9 @@
 -- Names are upper case, distinct in each language, hold no "." or "_", and none begins another.
 -- StWghtFoods: each food repeated StWeight times, rowids 1 to its row count.
 -- PData: the persons, empty.
+-- Write-ahead logging: the code closes connections whose readers it has not read to the end;
+-- with a rollback journal such a reader would keep every later write out ("database is locked").
+PRAGMA journal_mode = WAL;
 
 CREATE TABLE AppTbl (
     app_id TEXT NOT NULL PRIMARY KEY,

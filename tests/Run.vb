@@ -16,6 +16,7 @@ Public Module Run
     Public Answer As DialogResult = DialogResult.Yes
     Private ReadOnly Steps As New Dictionary(Of String, Action(Of Form))
     Private ReadOnly Handled As New HashSet(Of Form)
+    Private StepFailure As Exception
     Private ReadOnly Messages As New Resources.ResourceManager("LanroTo.resources", GetType(FrmRentador).Assembly)
 
     Private Current As FrmRentador
@@ -42,6 +43,7 @@ Public Module Run
             Sub()
                 Shown.Clear()
                 Handled.Clear()
+                StepFailure = Nothing
                 Answer = DialogResult.Yes
                 Dim Watch As New System.Windows.Forms.Timer With {.Interval = 100}
                 AddHandler Watch.Tick, AddressOf Answer_Dialogs
@@ -51,14 +53,16 @@ Public Module Run
                 Catch ex As Exception
                     Failure = ex
                 Finally
+                    If StepFailure IsNot Nothing Then Failure = StepFailure
                     Watch.Stop()
                     Steps.Clear()
                     CloseMain()
                 End Try
             End Sub)
         Worker.SetApartmentState(ApartmentState.STA)
+        Worker.IsBackground = True
         Worker.Start()
-        Worker.Join()
+        If Not Worker.Join(TimeSpan.FromMinutes(10)) Then Throw New TimeoutException("Still running after 10 minutes: " & String.Join(vbLf, Shown))
         If Failure IsNot Nothing Then Throw New Exception(Failure.Message & vbLf & String.Join(vbLf, Shown), Failure)
     End Sub
 
@@ -74,7 +78,16 @@ Public Module Run
                 Handled.Add(Open)
                 Dim DialogSteps As Action(Of Form) = Steps(Name)
                 Steps.Remove(Name)
-                DialogSteps(Open)
+                ' Posted, so that the timer answers the message boxes that the steps bring up.
+                Open.BeginInvoke(
+                    Sub()
+                        Try
+                            DialogSteps(Open)
+                        Catch ex As Exception
+                            StepFailure = ex
+                            Open.Close()
+                        End Try
+                    End Sub)
             End If
         Next
     End Sub
@@ -119,9 +132,6 @@ Public Module Run
     ''' <summary>Runs SQL on the program's Foods.db3 and returns the first column of each row.</summary>
     Public Function Query(ByVal sql As String, ParamArray values() As Object) As List(Of String)
         Dim Rows As New List(Of String)
-        ' The program leaves readers open; as at its exit, their locks go when they are collected.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
         Using Connection As New SQLiteConnection("Data Source=" & Folder & "/Foods.db3;Password=DB_PASSWORD_PLACEHOLDER")
             Connection.Open()
             Using Command As New SQLiteCommand(sql, Connection)
