@@ -45,6 +45,9 @@ Public Module Run
                 Handled.Clear()
                 StepFailure = Nothing
                 Answer = DialogResult.Yes
+                ' The runner's configuration lacks the program's settings section: the language
+                ' is set here as the program's App.config gives it.
+                Global.LanroTo.My.MySettings.Default.LastVal = "el-GR"
                 Dim Watch As New System.Windows.Forms.Timer With {.Interval = 100}
                 AddHandler Watch.Tick, AddressOf Answer_Dialogs
                 Watch.Start()
@@ -147,6 +150,70 @@ Public Module Run
         End Using
         Return Rows
     End Function
+
+    ''' <summary>
+    ''' Runs the body with another device stand-in on the port, whose contact value is given, and
+    ''' puts the shared one back after. Returns what the device logged.
+    ''' </summary>
+    Public Function WithDevice(ByVal patch As Integer, ByVal body As Action) As String
+        Dim Program As String = IO.Path.GetFullPath(Folder & "/../../../../stubs/Device/bin/Release/net48/Device.exe")
+        IO.File.Move(Port, "/dev/jalrolia.away")
+        Dim Link As New Process
+        Link.StartInfo = New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Port & " EXEC:'mono " & Program & " --patch " & patch & "'")
+        Link.StartInfo.UseShellExecute = False
+        Link.StartInfo.RedirectStandardError = True
+        Try
+            Link.Start()
+            Until(Function() IO.File.Exists(Port), 30)
+            body()
+        Finally
+            Link.Kill()
+            Link.WaitForExit()
+            IO.File.Delete(Port)
+            IO.File.Move("/dev/jalrolia.away", Port)
+        End Try
+        Return Link.StandardError.ReadToEnd()
+    End Function
+
+    ''' <summary>Types the path into a file dialog and accepts it.</summary>
+    Public Sub ChooseFile(ByVal dialog As Form, ByVal path As String)
+        Dim All As New List(Of Control)
+        Dim Pending As New Queue(Of Control)({dialog})
+        While Pending.Count > 0
+            For Each Child As Control In Pending.Dequeue().Controls
+                All.Add(Child)
+                Pending.Enqueue(Child)
+            Next
+        End While
+        All.OfType(Of ComboBox).First(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+        CType(dialog.AcceptButton, Button).PerformClick()
+    End Sub
+
+    ''' <summary>A user's double click on the control.</summary>
+    Public Sub DoubleClick(ByVal target As Control)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Saves a person (in the language shown) and picks it in FrmPerson as a user does; the
+    ''' main window then holds the person.
+    ''' </summary>
+    Public Sub PickPerson(ByVal main As FrmRentador, ByVal lastName As String, Optional ByVal modalities As String = "X  -__",
+                          Optional ByVal therapy As String = Nothing, Optional ByVal updated As Date = Nothing)
+        Query("DELETE FROM PData WHERE LName=@p0", lastName)
+        Query("INSERT INTO PData (LName, FName, Sex, Hght, Weight, YY, Lang, MMidx, DDidx, sxolio, EyeClrIdx, HairClrIdx, DateCrt, DateUpdt, Modalities, Therapy) " &
+              "VALUES (@p0, 'ELENI', 0, 165, 60, 1980, @p1, 0, 0, '', 0, 0, @p2, @p2, @p3, @p4)",
+              lastName, main.CmbCulture.SelectedIndex + 1, If(updated = Nothing, Today, updated).ToString("yyyy-MM-dd"), modalities, If(therapy, CObj(DBNull.Value)))
+        OnDialog("FrmPerson",
+            Sub(Dialog)
+                Dim Person As FrmPerson = CType(Dialog, FrmPerson)
+                Person.TxtSlct.Text = lastName
+                Person.RBtn1.Checked = True
+                Person.BtnEpilogi.PerformClick()
+                Person.BtnExit.PerformClick()
+            End Sub)
+        main.BtnPrsnData.PerformClick()
+    End Sub
 
     ''' <summary>
     ''' The state after registration with this device, with the licences given written to the
