@@ -139,6 +139,7 @@ Partial Public Class FrmRentador
         cmd.Connection = conDB
 
         MyDataReader = cmd.ExecuteReader()
+        MyDataReader.Read()
 
         ' RndNum below draws rowids from 1 to this count, so every row can be reached only
         ' while rowids run from 1 to the count without gaps.
@@ -507,6 +508,7 @@ Oups2000:
         cmd.Parameters.AddWithValue("@GrpId", GrpId)
 
         MyDataReader = cmd.ExecuteReader()
+        MyDataReader.Read()
 
         ' The count includes the FoodId 0 header row, so callers subtract one.
         FoodsNoFld = CheckDBNull(MyDataReader.Item("some_alias"), enumObjectType.StrType)

@@ -4,6 +4,7 @@
 ' and raises DataReceived from a thread that reads the port as data arrives.
 Imports System.IO
 Imports System.IO.Ports
+Imports System.Runtime.InteropServices
 Imports System.Text
 Imports System.Threading
 
@@ -17,6 +18,10 @@ Public Class SerialPort
 
     Public Shadows Event DataReceived As SerialDataReceivedEventHandler
 
+    <DllImport("libc")>
+    Private Shared Function tcflush(ByVal fd As Integer, ByVal queue As Integer) As Integer
+    End Function
+
     Public Shadows ReadOnly Property IsOpen As Boolean
         Get
             Return PortOut IsNot Nothing
@@ -27,6 +32,8 @@ Public Class SerialPort
         If IsOpen Then Throw New InvalidOperationException("The port is already open.")
         PortIn = New FileStream(PortName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
         PortOut = New FileStream(PortName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
+        ' As a serial driver does on open, what arrived before is dropped (TCIFLUSH).
+        tcflush(PortIn.SafeFileHandle.DangerousGetHandle().ToInt32(), 0)
         SyncLock Received
             Received.Clear()
         End SyncLock
@@ -37,8 +44,10 @@ Public Class SerialPort
 
     Public Shadows Sub Close()
         If Not IsOpen Then Return
-        ' A read that waits on the port holds it open until it returns: Abort ends that wait.
+        ' A read that waits on the port holds it open until it returns: Abort ends that wait,
+        ' before another reader of the port can start.
         Reader.Abort()
+        Reader.Join()
         PortOut.Close()
         PortOut = Nothing
         PortIn.Close()

@@ -219,7 +219,7 @@ Public Class TherapyTests
                     End Sub)
                 Main.BtnPrintTherapy.PerformClick()
                 Dim Printed As String() = Main.m_Lines.Cast(Of DGVPrinter.PrnElementInfo).Select(Function(Item) Item.Text).ToArray()
-                Assert.Equal({"  ", Today.ToString(), Text("PrintPage0001"), "ELENI  PRINTIDOU", " ", Text("PrintPage0002"),
+                Assert.Equal({"  ", CStr(Today), Text("PrintPage0001"), "ELENI  PRINTIDOU", " ", Text("PrintPage0002"),
                               "1. ", Listed(Main.LstDiscard)(0), "2. ", Listed(Main.LstDiscard)(1)}, Printed)
                 Assert.Empty(Shown)
             End Sub)
