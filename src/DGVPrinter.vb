@@ -9,13 +9,12 @@ Public Class DGVPrinter
 
     ''' <summary>
     ''' One piece of text: its line (from 1), its column (from 0, see WriteLN), its alignment at
-    ''' that column (the caller's "L": the text starts there), its size in points, 1 for bold,
-    ''' and the text.
+    ''' that column (the caller's is always "L": the text starts there), its size in points, 1 for
+    ''' bold, and the text.
     ''' </summary>
     Public Class PrnElementInfo
         Public ReadOnly Line As Integer
         Public ReadOnly Column As Integer
-        Public ReadOnly Align As String
         Public ReadOnly FontSize As Integer
         Public ReadOnly Bold As Integer
         Public ReadOnly Text As String
@@ -24,7 +23,6 @@ Public Class DGVPrinter
                        ByVal FontSize As Integer, ByVal Bold As Integer, ByVal Text As String)
             Me.Line = Line
             Me.Column = Column
-            Me.Align = Align
             Me.FontSize = FontSize
             Me.Bold = Bold
             Me.Text = Text

@@ -76,11 +76,15 @@ Public Class WindowTests
 
     ''' <summary>Runs xdotool (the user's mouse) and returns what it printed.</summary>
     Private Shared Function XDo(ByVal arguments As String) As String
-        Dim Tool As New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using Run As Process = Process.Start(Tool)
-            Dim Output As String = Run.StandardOutput.ReadToEnd()
-            Run.WaitForExit()
-            Return Output.Trim()
+        Return Output("timeout", "60 xdotool " & arguments)
+    End Function
+
+    Private Shared Function Output(ByVal command As String, ByVal arguments As String) As String
+        Dim Tool As New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using Started As Process = Process.Start(Tool)
+            Dim Printed As String = Started.StandardOutput.ReadToEnd()
+            Started.WaitForExit()
+            Return Printed.Trim()
         End Using
     End Function
 
@@ -92,23 +96,23 @@ Public Class WindowTests
         Dim Program As New ProcessStartInfo("mono", "LanroTo.exe") With {.WorkingDirectory = Folder, .UseShellExecute = False}
         Program.EnvironmentVariables("HOME") = Home
         Dim First As Process = Process.Start(Program)
-        Dim Programs = Function() Directory.GetDirectories("/proc").Where(Function(P) File.Exists(P & "/environ") AndAlso File.ReadAllText(P & "/environ").Contains("HOME=" & Home & vbNullChar)).ToArray()
+        Dim Programs = Function() Array.ConvertAll(Output("pgrep", "-f LanroTo.exe").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(Id) Process.GetProcessById(CInt(Id)))
         Try
             Dim Window As String = XDo("search --sync --onlyvisible --name ""RENTADOR ML jalrolia""").Split(CChar(vbLf)).First()
             ' The language box (GrpBxOrganon at 672, 6; CmbCulture at 96, 407 in it), then English in its list.
-            XDo("mousemove --window " & Window & " 865 423 click 1 sleep 1 mousemove --window " & Window & " 865 452 click 1")
-            Dim Box As String = XDo("search --sync --onlyvisible --name """ & Text("D_caption0001") & """").Split(CChar(vbLf)).First()
+            XDo("mousemove --window " & Window & " 865 423 click 1 sleep 1 mousemove --window " & Window & " 865 460 click 1")
+            Dim Box As String = XDo("search --sync --onlyvisible --name ""^" & Text("D_caption0001") & "$""").Split(CChar(vbLf)).First()
             Dim Size As String() = XDo("getwindowgeometry --shell " & Box).Split(CChar(vbLf))
             Dim Width As Integer = CInt(Size.First(Function(Line) Line.StartsWith("WIDTH=")).Substring(6))
             Dim Height As Integer = CInt(Size.First(Function(Line) Line.StartsWith("HEIGHT=")).Substring(7))
             XDo("mousemove --window " & Box & " " & (Width \ 2) & " " & (Height - 21) & " click 1")
             Assert.True(First.WaitForExit(30000))
-            Until(Function() Programs().Length > 0, 30)
+            Until(Function() Programs().Any(Function(Running) Running.Id <> First.Id), 30)
             Dim Saved As String = File.ReadAllText(Directory.GetFiles(Home, "user.config", SearchOption.AllDirectories).Single())
             Assert.Contains("<value>en-GB</value>", Saved)
         Finally
-            For Each Running As String In Programs()
-                Process.GetProcessById(CInt(Path.GetFileName(Running))).Kill()
+            For Each Running As Process In Programs()
+                Running.Kill()
             Next
             Until(Function() Programs().Length = 0, 30)
         End Try
