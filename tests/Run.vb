@@ -48,6 +48,10 @@ Public Module Run
                 ' The runner's configuration lacks the program's settings section: the language
                 ' is set here as the program's App.config gives it.
                 Global.LanroTo.My.MySettings.Default.LastVal = "el-GR"
+                ' The person as at a start of the program: none.
+                [Global].W_PersonId = 0 : [Global].W_LName = "" : [Global].W_FName = ""
+                [Global].W_Hght = "160" : [Global].W_Weight = "70" : [Global].W_Sex = 1
+                [Global].W_Modalities.Items.Clear()
                 Dim Watch As New System.Windows.Forms.Timer With {.Interval = 100}
                 AddHandler Watch.Tick, AddressOf Answer_Dialogs
                 Watch.Start()

@@ -53,6 +53,15 @@ Public Class TherapyTests
             End Sub)
     End Sub
 
+    ''' <summary>Clicks Test patch, and Stop test about 3.5 s later.</summary>
+    Private Shared Sub TestPatchFor3Seconds(ByVal Main As FrmRentador)
+        Dim Stopper As New System.Windows.Forms.Timer With {.Interval = 3500}
+        AddHandler Stopper.Tick, Sub() Main.BtnStopTest.PerformClick()
+        Stopper.Start()
+        Main.BtnTestPatch.PerformClick()
+        Stopper.Stop()
+    End Sub
+
     <Fact>
     Public Sub PoorContactStopsStartAndIsCountedByThePatchTest()
         Dim Log As String = WithDevice(150,
@@ -66,11 +75,7 @@ Public Class TherapyTests
                         Assert.Equal({Text("BtnStart_0002")}, Shown)
                         Assert.Empty(Main.LstDiscard.Items)
                         Assert.Equal("10", Main.TxtLicense.Text)
-                        Dim Stopper As New System.Windows.Forms.Timer With {.Interval = 3500}
-                        AddHandler Stopper.Tick, Sub() Main.BtnStopTest.PerformClick()
-                        Stopper.Start()
-                        Main.BtnTestPatch.PerformClick()
-                        Stopper.Stop()
+                        TestPatchFor3Seconds(Main)
                         Assert.Equal(Text("BtnStart_0004"), Main.LblPatch.Text)
                         Assert.InRange(CInt(Main.TxtPtCnt.Text), 2, 5)
                     End Sub)
@@ -85,11 +90,7 @@ Public Class TherapyTests
                 Registered(10)
                 Dim Main As FrmRentador = StartMain()
                 Dim Before As Integer = File.ReadAllLines(DeviceLog).Length
-                Dim Stopper As New System.Windows.Forms.Timer With {.Interval = 3500}
-                AddHandler Stopper.Tick, Sub() Main.BtnStopTest.PerformClick()
-                Stopper.Start()
-                Main.BtnTestPatch.PerformClick()
-                Stopper.Stop()
+                TestPatchFor3Seconds(Main)
                 Assert.Equal(Text("BtnStart_0003"), Main.LblPatch.Text)
                 Assert.False(Main.LblPatch.Visible)
                 Assert.True(Main.BtnTestPatch.Enabled)

@@ -95,13 +95,18 @@ Public Class WindowTests
         Directory.CreateDirectory(Home)
         Dim Program As New ProcessStartInfo("mono", "LanroTo.exe") With {.WorkingDirectory = Folder, .UseShellExecute = False}
         Program.EnvironmentVariables("HOME") = Home
+        Dim LicenceReads = Function() File.ReadAllLines(DeviceLog).Count(Function(Line) Line.StartsWith("< MyLS04"))
+        Dim Before As Integer = LicenceReads()
         Dim First As Process = Process.Start(Program)
         Dim Programs = Function() Array.ConvertAll(Output("pgrep", "-f LanroTo.exe").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(Id) Process.GetProcessById(CInt(Id)))
         Try
-            Dim Window As String = XDo("search --sync --onlyvisible --name ""RENTADOR ML jalrolia""").Split(CChar(vbLf)).First()
+            ' The window takes clicks once its start has read the licences.
+            Until(Function() LicenceReads() > Before, 60)
+            Threading.Thread.Sleep(1000)
+            Dim Window As String = XDo("search --sync --onlyvisible --pid " & First.Id & " --name ""^RENTADOR ML jalrolia""").Split(CChar(vbLf)).First()
             ' The language box (GrpBxOrganon at 672, 6; CmbCulture at 96, 407 in it), then English in its list.
             XDo("mousemove --window " & Window & " 865 423 click 1 sleep 1 mousemove --window " & Window & " 865 460 click 1")
-            Dim Box As String = XDo("search --sync --onlyvisible --name ""^" & Text("D_caption0001") & "$""").Split(CChar(vbLf)).First()
+            Dim Box As String = XDo("search --sync --onlyvisible --pid " & First.Id & " --name ""^" & Text("D_caption0001") & "$""").Split(CChar(vbLf)).First()
             Dim Size As String() = XDo("getwindowgeometry --shell " & Box).Split(CChar(vbLf))
             Dim Width As Integer = CInt(Size.First(Function(Line) Line.StartsWith("WIDTH=")).Substring(6))
             Dim Height As Integer = CInt(Size.First(Function(Line) Line.StartsWith("HEIGHT=")).Substring(7))
