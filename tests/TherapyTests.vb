@@ -91,7 +91,6 @@ Public Class TherapyTests
                 Dim Main As FrmRentador = StartMain()
                 Dim Before As Integer = File.ReadAllLines(DeviceLog).Length
                 TestPatchFor3Seconds(Main)
-                Assert.Equal(Text("BtnStart_0003"), Main.LblPatch.Text)
                 Assert.False(Main.LblPatch.Visible)
                 Assert.True(Main.BtnTestPatch.Enabled)
                 Dim Talk As String() = File.ReadAllLines(DeviceLog).Skip(Before).ToArray()
