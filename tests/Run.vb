@@ -64,6 +64,10 @@ Public Module Run
                     Watch.Stop()
                     Steps.Clear()
                     CloseMain()
+                    ' The program leaves its dialogs undisposed; Mono's finalizers would fail on them at exit.
+                    For Each Dialog As Form In Handled
+                        If Not Dialog.IsDisposed Then Dialog.Dispose()
+                    Next
                 End Try
             End Sub)
         Worker.SetApartmentState(ApartmentState.STA)
