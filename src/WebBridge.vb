@@ -127,10 +127,11 @@ Public Class WebBridge
 
     Private Function GetXMLResponse(ByRef req As WebRequest) As String
         Try
-            Dim resp As WebResponse = req.GetResponse()
-            Dim stream As Stream = resp.GetResponseStream()
-            Dim sr As StreamReader = New StreamReader(stream)
-            Return sr.ReadToEnd
+            Using resp As WebResponse = req.GetResponse()
+                Dim stream As Stream = resp.GetResponseStream()
+                Dim sr As StreamReader = New StreamReader(stream)
+                Return sr.ReadToEnd
+            End Using
         Catch ex As Exception
             ' An error whose message contains "500" shows no dialog. Both paths return the
             ' text "False".

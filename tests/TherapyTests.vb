@@ -226,14 +226,17 @@ Public Class TherapyTests
     End Sub
 
     <Fact>
-    Public Sub TheLicenceServerRefusesAndTheCountStays()
+    Public Sub TheLicenceServerRefusesEachRequestAndTheCountStays()
         OnWindowThread(
             Sub()
                 Registered(4)
                 Dim Main As FrmRentador = StartMain()
                 Shown.Clear()
-                Main.BtnLicense.PerformClick()
-                Assert.Equal({Text("D_BtnLicense_0003")}, Shown)
+                ' Three requests in one run: each answer must give its connection back.
+                For Press As Integer = 1 To 3
+                    Main.BtnLicense.PerformClick()
+                Next
+                Assert.Equal(Enumerable.Repeat(Text("D_BtnLicense_0003"), 3), Shown)
                 Assert.Equal("4", Main.TxtLicense.Text)
                 Assert.True(Main.BtnStart.Enabled)
             End Sub)
