@@ -138,6 +138,7 @@ Public Class FrmPerson
         ' empty, as during Years(), mina is 0 and Case Else gives 30 days.
         Dim mina As Integer = CmbMonth.SelectedItem
         Dim xroniait As Integer = CmbYear.SelectedItem
+        Dim mera As Integer = CmbDate.SelectedIndex
 
         CmbDate.Items.Clear()
 
@@ -159,7 +160,8 @@ Public Class FrmPerson
             proskollisi = j.ToString.PadLeft(2, "0")
             CmbDate.Items.Add(proskollisi)
         Next
-        CmbDate.SelectedIndex = 0
+        ' The chosen day stays, or the month's last day where the month is shorter.
+        CmbDate.SelectedIndex = Math.Min(Math.Max(mera, 0), mimeraftin - 1)
 
     End Function
     ''' <summary>
@@ -227,9 +229,12 @@ Public Class FrmPerson
         xp = 0
         xm = 0
 
-        ' An empty list returns 0 here and leaves W_EatBhvrMns, W_EatBhvrPls and both count boxes
-        ' at their old values.
+        ' An empty list returns 0 here, with both counts and both count boxes at 0.
         If Me.LstEatBehv.Items.Count = 0 Then
+            W_EatBhvrMns = 0
+            Me.TxtEBCntMinus.Text = 0
+            W_EatBhvrPls = 0
+            Me.TxtEBCntPlus.Text = 0
             Return 0
         End If
 
@@ -270,8 +275,8 @@ Public Class FrmPerson
                 Exit For
             End If
         Next
-        ' Month goes before day. Changing CmbMonth runs Days(), which rebuilds CmbDate and resets
-        ' it to the first day, so a day set first would be lost.
+        ' Month goes before day. Changing CmbMonth runs Days(), which rebuilds CmbDate for that
+        ' month, so a day set first could be cut to the month's last.
         Me.CmbMonth.SelectedIndex = W_MIdx
         ' W_DIdx must fit the rebuilt month. Index 30 (day 31) exists only in 31-day months, and
         ' index 28 in February only in years divisible by 4.
@@ -407,6 +412,7 @@ Public Class FrmPerson
 
 ErrorProg:
         MsgBox("Error: " & Err.Description)
+        SQLconnect.Close()
     End Function
 
     Private Function Rd_AllFoods(ByVal Lang As Integer) As Integer
@@ -489,6 +495,7 @@ ErrorProg:
 
 ErrorProg:
         MsgBox("Error: " & Err.Description)
+        SQLconnect.Close()
         Rd_AllFoods = Me.LstFoods.Items.Count
 
     End Function
@@ -894,6 +901,10 @@ ErrorProg:
     End Sub
     Private Sub CmbYear_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbYear.SelectedIndexChanged
         Call Days()
+        UpDateIndex = True
+        BtnUpDt.Enabled = True
+        BtnIns.Enabled = False
+        BtnDel.Enabled = False
     End Sub
     Private Sub BtnNewData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnIns.Click
         Me.BtnDel.Enabled = False
@@ -988,7 +999,12 @@ ErrorProg:
         If InsIndex Then
             answer = InsertPerson()
             ' InsIndex stays set after a failed insert, so pressing the button again retries it.
-            If answer Then InsIndex = False
+            ' A saved insert makes the new person the current one, with no edit pending.
+            If answer Then
+                InsIndex = False
+                UpDateIndex = False
+                CarentPerson = New PersonType(W_PersonId, W_FName, W_LName)
+            End If
         ElseIf UpDateIndex Then
             ' With no person picked there is nothing to update, so only the buttons are reset.
             If CarentPerson.id = 0 Then GoTo labeldel
@@ -1022,14 +1038,15 @@ labeldel:
     End Sub
     Private Sub TxtLName_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtLName.KeyUp
         ' The first character typed into the last name, when not already inserting, turns the form
-        ' into a new entry. Fields are cleared but that character is kept. This also fires when
-        ' the text is cut back to one character.
+        ' into a new entry. Fields are cleared but that character is kept, with the caret after it.
+        ' This also fires when the text is cut back to one character.
         If TxtLName.TextLength = 1 And InsIndex = False Then
             BtnDel.Enabled = False
 
             Dim sym As String = TxtLName.Text
             ClearValues()
             TxtLName.Text = sym
+            TxtLName.SelectionStart = TxtLName.TextLength
             InsIndex = True
 
             Me.BtnUpDt.Enabled = True
@@ -1073,6 +1090,9 @@ labeldel:
         Me.Cursor = Cursors.WaitCursor
         If answer = DialogResult.Yes Then
             Call DeletePerson(CarentPerson.id)
+            ' The deleted person is current no more; the refill picks the first one listed, if any.
+            W_PersonId = 0
+            CarentPerson = Nothing
             Call Fill_LstPerson(Me.TxtSlct.Text)
             InsIndex = False
             UpDateIndex = False
@@ -1082,7 +1102,7 @@ labeldel:
 
         Me.Cursor = Cursors.Arrow
     End Sub
-    Private Sub CmbDate_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbDate.TabIndexChanged
+    Private Sub CmbDate_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbDate.SelectedIndexChanged
         UpDateIndex = True
         BtnUpDt.Enabled = True
         BtnIns.Enabled = False

@@ -164,11 +164,11 @@ Module [Global]
             Return Me.id
         End Function
 
-        Public Function FirstName() As Long
+        Public Function FirstName() As String
             Return Me.FrName
         End Function
 
-        Public Function LastName() As Long
+        Public Function LastName() As String
             Return Me.LstName
         End Function
 

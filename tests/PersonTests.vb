@@ -77,23 +77,37 @@ Public Class PersonTests
                         Person.BtnEpilogi.PerformClick()
                         Person.LstPersons.SelectedIndex = Person.LstPersons.FindStringExact("PAPAS - ANNA")
                         Lists.Add(Person.TxtLName.Text & " " & Person.CmbYear.Text & "-" & Person.CmbMonth.Text & "-" & Person.CmbDate.Text & " " & Person.LstEatBehv.Items.Count)
+                        Person.CmbYear.SelectedIndex = Person.CmbYear.FindStringExact("1981")
+                        Lists.Add(Person.BtnUpDt.Enabled & " " & Person.CmbDate.Text)
                         Person.TxtWeight.Text = "58"
                         Person.RBtnMale.Checked = True
                         Person.BtnUpDt.PerformClick()
+                        Person.CmbDate.SelectedIndex = 9
+                        Lists.Add(Person.BtnUpDt.Enabled.ToString())
                         Person.LstPersons.SelectedIndex = Person.LstPersons.FindStringExact("KOPAPAS - ANNA")
                         Person.BtnDel.PerformClick()
+                        Lists.Add(Listed())
+                        Person.BtnCancel.PerformClick()
+                        Person.BtnIns.PerformClick()
+                        Person.TxtLName.Text = "ZAFIRIOU"
+                        Person.BtnUpDt.PerformClick()
+                        Person.TxtWeight.Text = "64"
+                        Person.RBtnMale.Checked = True
+                        Person.BtnUpDt.PerformClick()
                         Lists.Add(Listed())
                         Person.BtnExit.PerformClick()
                     End Sub)
                 Assert.Equal({"PAPADAKIS - ANNA,PAPAS - ANNA",
                               "KOPAPAS - ANNA,PAPADAKIS - ANNA,PAPAS - ANNA",
                               "KOPAPAS - ANNA,NIKOLAOU - ANNA,PAPADAKIS - ANNA,PAPAS - ANNA",
-                              "PAPAS 1980-03-05 1",
-                              "NIKOLAOU - ANNA,PAPADAKIS - ANNA,PAPAS - ANNA"}, Lists)
-                Assert.Equal({Text("P_FillLst_0001"), Text("P_BtnDel_0002") & vbCrLf & " Mr/Mrs KOPAPAS"}, Shown)
-                Assert.Equal({"58|1|" & Today.AddDays(-31).ToString("yyyy-MM-dd")},
-                             Query("SELECT Weight || '|' || Sex || '|' || DateUpdt FROM PData WHERE LName='PAPAS'"))
-                Assert.Contains("Last Name : NIKOLAOU", Main.RTxtPersonal.Text)
+                              "PAPAS 1980-03-05 1", "True 05", "True",
+                              "NIKOLAOU - ANNA,PAPADAKIS - ANNA,PAPAS - ANNA",
+                              "NIKOLAOU - ANNA,PAPADAKIS - ANNA,PAPAS - ANNA,ZAFIRIOU - N/A"}, Lists)
+                Assert.Equal({Text("P_FillLst_0001"), Text("P_BtnDel_0002") & vbCrLf & " Mr/Mrs KOPAPAS", Text("P_BtnExit_0002")}, Shown)
+                Assert.Equal({"58|1|1981|4|" & Today.AddDays(-31).ToString("yyyy-MM-dd")},
+                             Query("SELECT Weight || '|' || Sex || '|' || YY || '|' || DDidx || '|' || DateUpdt FROM PData WHERE LName='PAPAS'"))
+                Assert.Equal({"60|0", "64|1"}, Query("SELECT Weight || '|' || Sex FROM PData WHERE LName IN ('NIKOLAOU', 'ZAFIRIOU') ORDER BY LName"))
+                Assert.Contains("Last Name : ZAFIRIOU", Main.RTxtPersonal.Text)
             End Sub)
     End Sub
 
@@ -143,18 +157,28 @@ Public Class PersonTests
             Sub()
                 Registered(5)
                 [Global].W_PersonId = 0
+                Query("DELETE FROM PData WHERE LName='XANTHOU'")
+                Query("INSERT INTO PData (LName, FName, Sex, Hght, Weight, YY, Lang, MMidx, DDidx, sxolio, EyeClrIdx, HairClrIdx, DateUpdt, Modalities) VALUES ('XANTHOU', 'ANNA', 1, 165, 60, 1980, 1, 2, 4, '', 0, 0, '2026-01-01', 'X  -__')")
                 Dim Main As FrmRentador = StartMain()
                 InPersonWindow(Main,
                     Sub(Person)
+                        Person.TxtSlct.Text = "XANTHOU"
+                        Person.RBtn1.Checked = True
+                        Person.BtnEpilogi.PerformClick()
+                        Person.BtnDel.PerformClick()
                         Person.BtnCancel.PerformClick()
                         Person.BtnExit.PerformClick()
                         Person.BtnIns.PerformClick()
                         Person.TxtFName.Text = "ELENI"
                         Person.BtnUpDt.PerformClick()
-                        Person.BtnCancel.PerformClick()
+                        Person.TxtLName.Text = "XANTHOU"
+                        Person.RBtnFeMale.Checked = True
+                        Person.BtnUpDt.PerformClick()
+                        Person.BtnExit.PerformClick()
                         Person.Close()
                     End Sub)
-                Assert.Equal({Text("P_BtnExit_0001"), Text("P_InsertPer_0001")}, Shown)
+                Assert.Equal({Text("P_BtnDel_0002") & vbCrLf & " Mr/Mrs XANTHOU", Text("P_BtnExit_0001"), Text("P_InsertPer_0001"), Text("P_BtnExit_0002")}, Shown)
+                Assert.Contains("Last Name : XANTHOU", Main.RTxtPersonal.Text)
             End Sub)
     End Sub
 End Class
