@@ -128,6 +128,7 @@ Public Class frmMarkZeus
         Exit Function
 ErrorHandler:
         MsgBox("Error: " & Err.Description)
+        SQLiteDB_Connection.Close()
         Return False
     End Function
 
@@ -242,6 +243,7 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         MsgBox("Error: " & Err.Description)
+        SQLiteDB_Connection.Close()
         Return False
     End Function
 

@@ -297,7 +297,7 @@ Partial Public Class FrmRentador
 
     ''' <summary>
     ''' Only strings shorter than 5 characters are converted. Longer input returns 0 and leaves PCnt
-    ''' unchanged. Text that is not numeric fails the implicit Integer conversion. PCnt counts
+    ''' unchanged. Text that is not numeric, or empty, reads as 0. PCnt counts
     ''' consecutive values below 500 and resets on 500 or more: "123" adds 1, while "750" sets it to
     ''' 0.
     ''' </summary>
@@ -306,7 +306,7 @@ Partial Public Class FrmRentador
         Dim myVal As String = Trim(StrVal)
 
         If myVal.Length < 5 Then
-            RtrnInt = myVal
+            RtrnInt = Val(myVal)
             If RtrnInt < 500 Then 'Arbitary number
                 PCnt += 1
             Else
@@ -334,7 +334,9 @@ Partial Public Class FrmRentador
         Ready2Tnsmt = False
         WritePort(MyName)
 
-        While Not Ready2Tnsmt
+        ' A port that never answers its name is given 5 seconds, then taken as no JALROLIA.
+        Dim NameDue As Date = Now.AddSeconds(5)
+        While Not Ready2Tnsmt And Now < NameDue
             My.Application.DoEvents()
 
         End While
@@ -402,9 +404,9 @@ Partial Public Class FrmRentador
     End Function
 
     ''' <summary>
-    ''' Case 1 waits for the reply to "TPin on 100" before sending "GPin on". In case 0 the flag is
-    ''' not cleared before "TPin off", so the wait after it returns as soon as the flag is already
-    ''' True. Other StPatch values send nothing. With no Return, the function gives 0.
+    ''' Case 1 waits for the reply to "TPin on 100" before sending "GPin on", and case 0 for the
+    ''' reply to "TPin off" before sending "GPin off". Other StPatch values send nothing. With no
+    ''' Return, the function gives 0.
     ''' </summary>
     Public Function Strt_Stop_Tone(ByVal StPatch As Integer) As Integer
         Dim Adj_String As String
@@ -448,6 +450,7 @@ Partial Public Class FrmRentador
                     Sleep(10)
                     My.Application.DoEvents()
                 Next
+                Ready2Tnsmt = False
                 Adj_String = "TPin off"
                 WritePort(Adj_String)
 
@@ -496,8 +499,8 @@ Partial Public Class FrmRentador
     End Function
 
     ''' <summary>
-    ''' Whatever line arrived last is returned as the serial number. The poll exits early only if a
-    ''' device name line arrives in the meantime.
+    ''' The line that answers MySN is returned as the serial number, whatever arrives during the
+    ''' poll after it. The poll exits early only if a device name line arrives in the meantime.
     ''' </summary>
     Public Function Get_OrganonId() As String
 
@@ -511,6 +514,7 @@ Partial Public Class FrmRentador
             My.Application.DoEvents()
 
         End While
+        Dim SerialNo As String = RdString
 
         For i = 0 To 100
             Sleep(20)
@@ -519,7 +523,7 @@ Partial Public Class FrmRentador
                 Exit For
             End If
         Next
-        Return RdString
+        Return SerialNo
     End Function
 
     ''' <summary>
@@ -573,6 +577,12 @@ Partial Public Class FrmRentador
                         System.Threading.Thread.Sleep(1000)
                         My.Application.DoEvents()
                     End If
+                Else
+                    ' A port that opened but took no write is closed too, for the same reason.
+                    Try
+                        mySPort.Close()
+                    Catch myErr As Exception
+                    End Try
                 End If
             Next
             If PortFound = 0 Then
@@ -757,12 +767,13 @@ Partial Public Class FrmRentador
         End While
         TxtCnt.Text = CStr(TestItems)
 
-
+        rScalarValue.Close()
         connection.Close()
         Return TestItems
 
 ErrH:
         MsgBox("Error: " & Err.Description)
+        connection.Close()
 
     End Function
 

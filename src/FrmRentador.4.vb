@@ -301,6 +301,7 @@ Partial Public Class FrmRentador
                     ' reading of 300 or more resets PCnt.
                     If Rd_PatchVal() < 300 Then
                         PCnt += 1
+                        conDB.Close()
                         Return 0
                     Else
                         PCnt = 0
@@ -432,6 +433,7 @@ Oups2000:
 
 Oups2000:
         MsgBox("Error: " + Err.Description)
+        conDB.Close()
         Return FoodNameFld
     End Function
 
@@ -488,6 +490,7 @@ Oups2000:
 
 Oups2000:
         MsgBox("Error: " + Err.Description)
+        conDB.Close()
         Return FoodNameFld
     End Function
     'Συνάρτηση Απόδοσης Πλήθους Τροφών Κάθε ΟΜΑΔΑΣ
@@ -625,7 +628,7 @@ Oups2000:
         cmd.Connection = conDB
         MyDataReader = cmd.ExecuteReader()
 
-        If MyDataReader.FieldCount > 0 Then
+        If MyDataReader.HasRows Then
             conDB.Close()
             Return True
 
@@ -722,11 +725,11 @@ Oups2005:
         cmd.Connection = conDB
         MyDataReader = cmd.ExecuteReader()
 
-        If MyDataReader.FieldCount > 0 Then
+        If MyDataReader.HasRows Then
             conDB.Close()
             Return True
             'Σημείωση: Εδώ δεν αποτελεί λάθος των ΕΙΔΩΝ
-            'Δεν είναι δυνατόν να υπάρχουν 0 has row(s) in the query. 
+            'Without AppTbl the query has no row, and the file is refused below.
         Else
             myReply = MessageBox.Show(RM.GetString("TestDBFl_0002"), _
                                         RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Information)

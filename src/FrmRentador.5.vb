@@ -276,7 +276,7 @@ err_:
 
         Dim openFileDialog1 As New OpenFileDialog()
         Dim StrFlToOpen As String = ""
-        Dim ContinueAnswer As String = MsgBox(RM.GetString("D_Load_0006"), MsgBoxStyle.YesNo + MsgBoxStyle.AbortRetryIgnore, "RENTADOR")
+        Dim ContinueAnswer As String = MsgBox(RM.GetString("D_Load_0006"), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "RENTADOR")
         Dim LastDir As String = My.Settings.LastDir
         If String.IsNullOrEmpty(LastDir) Then
             LastDir = Application.StartupPath
@@ -321,6 +321,7 @@ err_:
 
             If Type0 <> "type=d41" Then
                 MessageBox.Show(RM.GetString("D_Load_0007"), "RENTADOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                st.Close()
                 Return False
             End If
 
@@ -337,6 +338,7 @@ err_:
                 Lst0 = Split(TextLine, ".")
                 If Lst0.Length <> 2 Then
                     MessageBox.Show(RM.GetString("D_Load_0007") & vbCrLf & StrFlToOpen & vbCrLf, "RENTADOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    st.Close()
                     Return False
                 End If
                 DelNutriName = Lst0(1).Trim
@@ -347,9 +349,8 @@ err_:
             st.Close()
             Me.TxtDscrdCnt.Text = Me.LstDiscard.Items.Count
         End If
-        ' Stores the chosen file's full path, not its folder; it is read back as LastDir on the
-        ' next call.
-        My.Settings.LastDir = StrFlToOpen
+        ' Stores the chosen file's folder; it is read back as LastDir on the next call.
+        If StrFlToOpen <> "" Then My.Settings.LastDir = Path.GetDirectoryName(StrFlToOpen)
         My.Settings.Save()
         Return True
     End Function
@@ -457,9 +458,9 @@ err_:
             End If
 
 
-            ' FindString matches the start of an item, ignoring case, so an old item that begins
-            ' with NutName counts as already known.
-            Index = OLD_Modalities.FindString(NutName)
+            ' FindStringExact matches a whole item, ignoring case, so only the same item counts as
+            ' already known.
+            Index = OLD_Modalities.FindStringExact(NutName)
 
             If Index = -1 Then
                 IFounded += 1

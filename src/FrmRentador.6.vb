@@ -90,7 +90,6 @@ Partial Public Class FrmRentador
 
             WaitSec(3)
         Next
-        LstDiscard.Items.Insert(i, Sentence)
         'ΤΕΛΟΣ ΡΟΥΤΙΝΑΣ
         LblWait.Visible = False
         PrgrsBar.Visible = False
@@ -199,9 +198,9 @@ Partial Public Class FrmRentador
         End If
 
         selFood = LstFoods.SelectedItem
-        ' FindString matches case-insensitively on the start of an entry. If an existing entry
-        ' begins with this title, the title is not added again.
-        iindex = LstDiscard.FindString(selFood.title)
+        ' FindStringExact matches a whole entry, ignoring case. If an entry is this title, the
+        ' title is not added again.
+        iindex = LstDiscard.FindStringExact(selFood.title)
         If iindex = -1 Then LstDiscard.Items.Add(selFood.title)
 
         TxtDscrdCnt.Text = LstDiscard.Items.Count
@@ -254,7 +253,7 @@ Partial Public Class FrmRentador
         End If
 
         selFood = LstFoods.SelectedItem
-        iindex = LstDiscard.FindString(selFood.title)
+        iindex = LstDiscard.FindStringExact(selFood.title)
         If iindex = -1 Then LstDiscard.Items.Add(selFood.title)
 
         TxtDscrdCnt.Text = LstDiscard.Items.Count
@@ -542,6 +541,7 @@ ErrorHandling:
             Dim MyPrintPreviewDialog As PrintPreviewDialog = New PrintPreviewDialog()
             MyPrintPreviewDialog.Document = GenikoPDoc
             MyPrintPreviewDialog.ShowDialog()
+            MyPrintPreviewDialog.Dispose()
         End If
 
         BtnSlct.Enabled = False
@@ -551,11 +551,8 @@ ErrorHandling:
 
     Private Sub BtnTestPatch_Click(sender As Object, e As EventArgs) Handles BtnTestPatch.Click
         Dim ConnUseCNT As Integer = 0
+        ' TestConnected has told the user of a failed write and closed the program.
         If Not TestConnected() Then
-            MessageBox.Show(RM.GetString("TestConn_0001a") & vbCrLf & RM.GetString("TestConn_0001b") _
-                            & vbCrLf & RM.GetString("TestConn_0001c"), _
-                            RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Error)
-            OFF_PinGRY()
             Me.Close()
             Application.Exit()
             Exit Sub
@@ -596,6 +593,7 @@ ErrorHandling:
 
             Else
                 ConnUseCNT = 0
+                TxtPtCnt.Text = ConnUseCNT.ToString
                 LblPatch.Text = RM.GetString("BtnStart_0003")
                 LblPatch.ForeColor = Color.DarkGreen
 

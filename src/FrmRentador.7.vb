@@ -35,10 +35,8 @@ Partial Public Class FrmRentador
         BtnExit.Enabled = False
 
         res = TestConnected()
+        ' TestConnected has told the user of a failed write and closed the program.
         If res = False Then
-            MessageBox.Show(RM.GetString("TestConn_0001a") & vbNewLine & RM.GetString("TestConn_0001b") & vbNewLine & RM.GetString("TestConn_0001c"), RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-            OFF_PinGRY()
             Me.Close()
             Application.Exit()
         Else
@@ -108,7 +106,7 @@ Partial Public Class FrmRentador
                     BtnLicense.Enabled = True
                     BtnClr.Enabled = True
 
-
+                    BtnExit.Enabled = True
                     LblPatch.Visible = False
                     Exit Sub
                 Else
@@ -129,6 +127,10 @@ Partial Public Class FrmRentador
                     BtnSaveTherapy.Enabled = True
                     BtnRestoreTherapy.Enabled = True
                     BtnPrsnData.Enabled = True
+                    BtnPrintTherapy.Enabled = True
+                    BtnRegisterMe.Enabled = True
+                    BtnLicense.Enabled = True
+                    BtnClr.Enabled = True
 
                     BtnExit.Enabled = True
                     Exit Sub

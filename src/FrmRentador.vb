@@ -125,7 +125,7 @@ Partial Public Class FrmRentador
     ''' This blocks the calling thread, so on the UI thread the form neither repaints nor takes
     ''' input until it returns.
     ''' </summary>
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private UsePort As String
     Private PortError As Integer

@@ -23,7 +23,7 @@ Public Class RuleTests
         Dim Main As New FrmRentador
         Assert.Equal(450, Main.RcvIsNum(" 450 "))
         Assert.Equal(0, Main.RcvIsNum("12345"))
-        Assert.Throws(Of InvalidCastException)(Function() Main.RcvIsNum("ON"))
+        Assert.Equal(0, Main.RcvIsNum(""))
     End Sub
 
     <Fact>

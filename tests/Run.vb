@@ -164,10 +164,17 @@ Public Module Run
     ''' puts the shared one back after. Returns what the device logged.
     ''' </summary>
     Public Function WithDevice(ByVal patch As Integer, ByVal body As Action) As String
-        Dim Program As String = IO.Path.GetFullPath(Folder & "/../../../../stubs/Device/bin/Release/net48/Device.exe")
+        Return OnPort("mono " & IO.Path.GetFullPath(Folder & "/../../../../stubs/Device/bin/Release/net48/Device.exe") & " --patch " & patch, body)
+    End Function
+
+    ''' <summary>
+    ''' Runs the body with this command on the other end of the port instead of the shared device
+    ''' stand-in, and puts that one back after. Returns what the command wrote to its errors.
+    ''' </summary>
+    Public Function OnPort(ByVal command As String, ByVal body As Action) As String
         IO.File.Move(Port, "/dev/jalrolia.away")
         Dim Link As New Process
-        Link.StartInfo = New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Port & " EXEC:'mono " & Program & " --patch " & patch & "'")
+        Link.StartInfo = New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Port & " EXEC:'" & command & "'")
         Link.StartInfo.UseShellExecute = False
         Link.StartInfo.RedirectStandardError = True
         Try

@@ -47,6 +47,21 @@ Public Class StartUpTests
     End Sub
 
     <Fact>
+    Public Sub APortThatAnswersButNeverTellsItsNameIsNoJalrolia()
+        Dim Script As String = Folder & "/silent-port.sh"
+        File.WriteAllText(Script, "head -c 7 >/dev/null" & vbLf & "echo 'YELLOW -> Online'" & vbLf & "exec cat >/dev/null" & vbLf)
+        OnPort("sh " & Script,
+            Sub()
+                OnWindowThread(
+                    Sub()
+                        Dim Main As FrmRentador = StartMain()
+                        Assert.Equal({Text("D_Load_0001")}, Shown)
+                        Assert.Equal(": UnNown", Main.LblType.Text)
+                    End Sub)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WithoutFoodsDb3TheProgramStops()
         Dim Path As String = Folder & "/Foods.db3"
         OnWindowThread(
@@ -59,6 +74,16 @@ Public Class StartUpTests
                     File.Move(Path & ".away", Path)
                 End Try
                 Assert.Equal({Text("TestDBFl_0001a") & Application.StartupPath & "\Foods.db3" & Text("TestDBFl_0001b")}, Shown)
+            End Sub)
+        OnWindowThread(
+            Sub()
+                Query("ALTER TABLE AppTbl RENAME TO AppTblAway")
+                Try
+                    StartMain()
+                Finally
+                    Query("ALTER TABLE AppTblAway RENAME TO AppTbl")
+                End Try
+                Assert.Equal({Text("TestDBFl_0002")}, Shown)
             End Sub)
     End Sub
 

@@ -63,7 +63,7 @@ Public Class TherapyTests
     End Sub
 
     <Fact>
-    Public Sub PoorContactStopsStartAndIsCountedByThePatchTest()
+    Public Sub EmptyFieldsAndPoorContactStopStartAndThePatchTestCountsPoorContact()
         Dim Log As String = WithDevice(150,
             Sub()
                 OnWindowThread(
@@ -71,10 +71,17 @@ Public Class TherapyTests
                         Registered(10)
                         Dim Main As FrmRentador = StartMain()
                         PickPerson(Main, "POORIDOU")
+                        [Global].W_Hght = ""
                         Main.BtnStart.PerformClick()
-                        Assert.Equal({Text("BtnStart_0002")}, Shown)
+                        Assert.True(Main.BtnExit.Enabled)
+                        [Global].W_Hght = "165"
+                        Main.BtnStart.PerformClick()
+                        Assert.Equal({Text("BtnStart_0001"), Text("BtnStart_0002")}, Shown)
                         Assert.Empty(Main.LstDiscard.Items)
                         Assert.Equal("10", Main.TxtLicense.Text)
+                        For Each Button As Button In {Main.BtnPrintTherapy, Main.BtnRegisterMe, Main.BtnLicense, Main.BtnClr, Main.BtnExit}
+                            Assert.True(Button.Enabled, Button.Name)
+                        Next
                         TestPatchFor3Seconds(Main)
                         Assert.Equal(Text("BtnStart_0004"), Main.LblPatch.Text)
                         Assert.InRange(CInt(Main.TxtPtCnt.Text), 2, 5)
@@ -120,9 +127,9 @@ Public Class TherapyTests
                 Main.BtnAdjast.PerformClick()
                 Assert.Empty(Shown)
                 Dim Marked As String() = Listed(Main.LstDiscard)
-                Assert.Equal(5, Marked.Length)
+                Assert.Equal(4, Marked.Length)
                 Assert.Equal(Food(14, 2) & "  ***** **", Marked(2))
-                Assert.True(Marked.Take(4).All(Function(Line) Line.EndsWith("  ***** **")))
+                Assert.True(Marked.All(Function(Line) Line.EndsWith("  ***** **")))
                 Dim Talk As String() = File.ReadAllLines(DeviceLog).Skip(Before).ToArray()
                 Assert.Contains(Talk, Function(Line) Line.Contains("TPin on 400"))
                 Assert.Contains(Talk, Function(Line) Line.Contains("GPin off"))
@@ -138,6 +145,7 @@ Public Class TherapyTests
                 Dim Main As FrmRentador = StartMain()
                 PickPerson(Main, "BROWSIDOU", therapy:="_" & Food(10, 1))
                 Main.BtnStart.PerformClick()
+                Restore(Main, Folder & "/Therapy/ELENI_BROWSIDOU_1.d41", "type=d41", "", "1. " & Food(12, 1) & " ΚΑΤΣΙΚΑΣ")
                 Main.BtnAdd.PerformClick()
                 Main.BtnSlct.PerformClick()
                 Assert.Equal(14, Main.LstGroups.Items.Count)
@@ -155,11 +163,11 @@ Public Class TherapyTests
                 Next
                 Main.LstDiscard.SelectedIndex = Main.LstDiscard.FindStringExact(Food(10, 2))
                 Main.BtnRmvFood.PerformClick()
-                Assert.Equal({Food(10, 1), Food(12, 1), Food(10, 3)}.OrderBy(Function(Name) Name, StringComparer.CurrentCulture), Listed(Main.LstDiscard))
+                Assert.Equal({Food(12, 1), Food(12, 1) & " ΚΑΤΣΙΚΑΣ", Food(10, 3)}.OrderBy(Function(Name) Name, StringComparer.CurrentCulture), Listed(Main.LstDiscard))
                 Assert.Equal("3", Main.TxtDscrdCnt.Text)
                 Main.LstFoods.ClearSelected()
                 Main.BtnAddDscrdFood.PerformClick()
-                Assert.Equal({Text("BtnAdd_C_0001"), Text("LstFoods_DC_0001")}, Shown)
+                Assert.Equal({Text("D_Load_0006"), Text("BtnAdd_C_0001"), Text("LstFoods_DC_0001")}, Shown)
                 Main.BtnClr.PerformClick()
                 Assert.Empty(Main.LstDiscard.Items)
                 Assert.False(Main.BtnSlct.Enabled)
