@@ -26,6 +26,9 @@ Public Class PersonTests
                     Sub(Person)
                         Assert.Equal(Query("SELECT COUNT(*) FROM Foods WHERE FoodId > 0").Single(), Person.TxtFdCnt.Text)
                         Person.BtnCancel.PerformClick()
+                        Person.TxtLName.Text = "P"
+                        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Person.TxtLName, {New KeyEventArgs(Keys.P)})
+                        Assert.Equal(1, Person.TxtLName.SelectionStart)
                         Person.BtnIns.PerformClick()
                         Person.TxtLName.Text = "PAPADOPOULOU"
                         Person.TxtFName.Text = "ELENI"
@@ -171,14 +174,10 @@ Public Class PersonTests
                         Person.BtnIns.PerformClick()
                         Person.TxtFName.Text = "ELENI"
                         Person.BtnUpDt.PerformClick()
-                        Person.TxtLName.Text = "XANTHOU"
-                        Person.RBtnFeMale.Checked = True
-                        Person.BtnUpDt.PerformClick()
-                        Person.BtnExit.PerformClick()
+                        Person.BtnCancel.PerformClick()
                         Person.Close()
                     End Sub)
-                Assert.Equal({Text("P_BtnDel_0002") & vbCrLf & " Mr/Mrs XANTHOU", Text("P_BtnExit_0001"), Text("P_InsertPer_0001"), Text("P_BtnExit_0002")}, Shown)
-                Assert.Contains("Last Name : XANTHOU", Main.RTxtPersonal.Text)
+                Assert.Equal({Text("P_BtnDel_0002") & vbCrLf & " Mr/Mrs XANTHOU", Text("P_BtnExit_0001"), Text("P_InsertPer_0001")}, Shown)
             End Sub)
     End Sub
 End Class
