@@ -22,6 +22,19 @@ Public Class SerialPort
     Private Shared Function tcflush(ByVal fd As Integer, ByVal queue As Integer) As Integer
     End Function
 
+    <StructLayout(LayoutKind.Sequential)>
+    Private Structure PollFd
+        Public Fd As Integer
+        Public Events As Short
+        Public Returned As Short
+    End Structure
+
+    <DllImport("libc")>
+    Private Shared Function poll(ByRef fds As PollFd, ByVal count As UIntPtr, ByVal timeout As Integer) As Integer
+    End Function
+
+    Private Closing As Boolean
+
     Public Shadows ReadOnly Property IsOpen As Boolean
         Get
             Return PortOut IsNot Nothing
@@ -37,6 +50,7 @@ Public Class SerialPort
         SyncLock Received
             Received.Clear()
         End SyncLock
+        Closing = False
         Reader = New Thread(AddressOf ReadFromPort)
         Reader.IsBackground = True
         Reader.Start(PortIn)
@@ -44,9 +58,10 @@ Public Class SerialPort
 
     Public Shadows Sub Close()
         If Not IsOpen Then Return
-        ' A read that waits on the port holds it open until it returns: Abort ends that wait,
-        ' before another reader of the port can start.
-        Reader.Abort()
+        ' The reader waits for the port in slices of 100 ms and reads only what has arrived, so it
+        ' ends here without taking a reply meant for the port's next reader (an Abort did not
+        ' always end a read that waited, which then took the next reply).
+        Closing = True
         Reader.Join()
         PortOut.Close()
         PortOut = Nothing
@@ -90,8 +105,14 @@ Public Class SerialPort
     Private Sub ReadFromPort(ByVal state As Object)
         Dim Source As FileStream = CType(state, FileStream)
         Dim Buffer(255) As Byte
+        Dim Wait As PollFd
+        Wait.Fd = Source.SafeFileHandle.DangerousGetHandle().ToInt32()
+        Wait.Events = 1 ' POLLIN
         Try
             Do
+                Dim Ready As Integer = poll(Wait, New UIntPtr(1UI), 100)
+                If Closing Then Exit Do
+                If Ready <= 0 Then Continue Do
                 Dim Count As Integer = Source.Read(Buffer, 0, Buffer.Length)
                 ' End of file (a port that never answers) or a port closed meanwhile ends it.
                 If Count <= 0 OrElse Source IsNot PortIn Then Exit Do
