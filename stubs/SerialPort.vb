@@ -62,7 +62,12 @@ Public Class SerialPort
         ' ends here without taking a reply meant for the port's next reader (an Abort did not
         ' always end a read that waited, which then took the next reply).
         Closing = True
-        Reader.Join()
+        ' A reader still in a DataReceived handler, which may wait for the thread closing the
+        ' port, is aborted there.
+        If Not Reader.Join(1000) Then
+            Reader.Abort()
+            Reader.Join()
+        End If
         PortOut.Close()
         PortOut = Nothing
         PortIn.Close()
