@@ -34,7 +34,7 @@ Public Class FrmPerson
                 End If
             ' Keypad plus and minus work as the add and remove item buttons.
             Case Windows.Forms.Keys.Add
-                BtnSymptom_Click(Nothing, EventArgs.Empty)
+                BtnAddItem_Click(Nothing, EventArgs.Empty)
             Case Windows.Forms.Keys.Subtract
                 BtnRmveItem_Click(Nothing, EventArgs.Empty)
             ' With KeyPreview on, any other key released anywhere on the form marks the record as
@@ -906,7 +906,7 @@ ErrorProg:
         BtnIns.Enabled = False
         BtnDel.Enabled = False
     End Sub
-    Private Sub BtnNewData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnIns.Click
+    Private Sub BtnIns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnIns.Click
         Me.BtnDel.Enabled = False
         Call ClearValues()
         InsIndex = True
@@ -1127,7 +1127,7 @@ labeldel:
         BtnIns.Enabled = False
         BtnDel.Enabled = False
     End Sub
-    Private Sub BtnSymptom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAddItem.Click
+    Private Sub BtnAddItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAddItem.Click
 
         Dim idx As Integer = 0
         Dim sym As String = ""

@@ -163,7 +163,7 @@ Partial Public Class FrmRentador
         System.Windows.Forms.Application.Restart()
     End Sub
 
-    Private Sub LstBxNtGroup_DoubleClick(sender As Object, e As EventArgs) Handles LstGroups.DoubleClick
+    Private Sub LstGroups_DoubleClick(sender As Object, e As EventArgs) Handles LstGroups.DoubleClick
         Dim curGr As FoodType
         Dim TempInt As Integer
 
@@ -274,7 +274,7 @@ Partial Public Class FrmRentador
         Next
     End Function
 
-    Private Sub MyPrintDocument_PrintPage(ByVal sender As Object, _
+    Private Sub GenikoPDoc_PrintPage(ByVal sender As Object, _
             ByVal e As System.Drawing.Printing.PrintPageEventArgs) _
            Handles GenikoPDoc.PrintPage
 
@@ -615,9 +615,5 @@ ErrorHandling:
         If Rd_Jalrolia_License() > 0 Then BtnStart.Enabled = True
         LblPatch.Visible = False
     End Sub
-
-#Region " Windows Form Designer generated code "
-
-#End Region
 
 End Class

@@ -6,7 +6,7 @@ Imports System.Threading
 Partial Public Class FrmRentador
     Inherits System.Windows.Forms.Form
 
-    Private Sub FrmJalrolia_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FrmRentador_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         BtnExit.Enabled = False
         Me.Text = "RENTADOR ML jalrolia " & My.Application.Info.Version.ToString

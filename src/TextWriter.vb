@@ -1,6 +1,6 @@
 Public Class TextWriter
 
-    Private Sub FrmText_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub TextWriter_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim workingRectangle As Rectangle = SystemInformation.WorkingArea
         ' Centres the form on the working area, which excludes the taskbar.
         Dim x As Integer = workingRectangle.Left + (workingRectangle.Width - Me.Width) / 2
