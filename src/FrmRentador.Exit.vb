@@ -29,7 +29,7 @@ Partial Public Class FrmRentador
         Else
             ' The shutdown order matters: stop the tone and detach the port handler before the
             ' pins are switched off and the form closes.
-            Strt_Stop_Tone(0)                'Σταμάτα τον ήχο του buzzer
+            Strt_Stop_Tone(Patch.StopTone)  'Σταμάτα τον ήχο του buzzer
             ' DataReceived fires on a worker thread, so detaching it first keeps incoming port
             ' data from reaching a handler while the form is being torn down.
             RemoveHandler mySPort.DataReceived, AddressOf Me.mySPort_DataReceived

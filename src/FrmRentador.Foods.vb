@@ -299,7 +299,7 @@ Partial Public Class FrmRentador
 
                     ' A reading below 300 stops the list with 0 and adds one to PCnt. Any
                     ' reading of 300 or more resets PCnt.
-                    If Rd_PatchVal() < 300 Then
+                    If Rd_PatchVal() < Patch_Val Then
                         PCnt += 1
                         conDB.Close()
                         Return 0
@@ -339,7 +339,7 @@ Partial Public Class FrmRentador
                 PrgrsBar.Value = hh
             End If
 
-            If Rd_PatchVal() < 300 Then
+            If Rd_PatchVal() < Patch_Val Then
                 PCnt += 1
                 Return 0
             Else

@@ -578,14 +578,14 @@ ErrorHandling:
 
         LblPatch.Visible = True
         DoTest = True
-        Strt_Stop_Tone(1)
+        Strt_Stop_Tone(Patch.StartTone)
 
         ' Runs until BtnStopTest clears DoTest. That click is handled through the DoEvents calls
         ' in the loop.
         While DoTest
             ' A reading below 300 counts as poor contact. TxtPtCnt shows consecutive poor
             ' readings, so three in a row show 3, and one reading of 300 or more resets it to 0.
-            If Rd_PatchVal() < 300 Then
+            If Rd_PatchVal() < Patch_Val Then
                 LblPatch.Text = RM.GetString("BtnStart_0004")
                 LblPatch.ForeColor = Color.Red
                 ConnUseCNT = ConnUseCNT + 1
@@ -602,7 +602,7 @@ ErrorHandling:
             Threading.Thread.Sleep(1000)
             Application.DoEvents()
         End While
-        Strt_Stop_Tone(0)
+        Strt_Stop_Tone(Patch.StopTone)
         LblPatch.Visible = False
 
     End Sub

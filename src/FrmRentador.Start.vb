@@ -18,7 +18,7 @@ Partial Public Class FrmRentador
         LstFoods.Items.Clear()
         LstDiscard.Items.Clear()
         TxtDscrdCnt.Text = 0
-        Strt_Stop_Tone(1)
+        Strt_Stop_Tone(Patch.StartTone)
 
         BtnStart.Enabled = False
         BtnTestPatch.Enabled = False
@@ -43,7 +43,7 @@ Partial Public Class FrmRentador
 
             If (OrganON < 1) Then
                 MessageBox.Show(RM.GetString("BtnTestP_0001"), RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Strt_Stop_Tone(0)
+                Strt_Stop_Tone(Patch.StopTone)
                 BtnStart.Enabled = True
                 BtnTestPatch.Enabled = True
                 BtnSaveTherapy.Enabled = True
@@ -58,7 +58,7 @@ Partial Public Class FrmRentador
                 Exit Sub
             End If
             If PortError > 0 Then
-                Strt_Stop_Tone(0)
+                Strt_Stop_Tone(Patch.StopTone)
                 MessageBox.Show(RM.GetString("FPort_0002"), RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 BtnStart.Enabled = True
                 BtnTestPatch.Enabled = True
@@ -78,7 +78,7 @@ Partial Public Class FrmRentador
             TxtLicense.Text = NofLcns.ToString
             If NofLcns <= 0 Then
                 Enable_app(False)
-                Strt_Stop_Tone(0)
+                Strt_Stop_Tone(Patch.StopTone)
                 MessageBox.Show(RM.GetString("D_Load_0004"), RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 BtnLicense.Enabled = True
                 Exit Sub
@@ -92,7 +92,7 @@ Partial Public Class FrmRentador
 
                 i = ChkInputFields()
                 If i > 0 Then
-                    Strt_Stop_Tone(0)
+                    Strt_Stop_Tone(Patch.StopTone)
 
                     MessageBox.Show(RM.GetString("BtnStart_0001"), RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
@@ -114,10 +114,10 @@ Partial Public Class FrmRentador
                 End If
 
                 i = Rd_PatchVal()
-                If i < 300 Then
+                If i < Patch_Val Then
                     LblPatch.Text = RM.GetString("BtnStart_0004")
                     LblPatch.ForeColor = Color.Red
-                    Strt_Stop_Tone(0)
+                    Strt_Stop_Tone(Patch.StopTone)
                     MessageBox.Show(RM.GetString("BtnStart_0002"), RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     BtnStart.Enabled = True
                     BtnTestPatch.Enabled = True
@@ -152,7 +152,7 @@ Partial Public Class FrmRentador
 
                     BtnExit.Enabled = False
 
-                    If i = 3 Then
+                    If i = TestPatch.Renewal Then
                         If Fill_DiscardList() > 0 Then
                             UpDateTherapeutics(W_PersonId)
 
@@ -160,14 +160,14 @@ Partial Public Class FrmRentador
                             BtnAdjast.Enabled = True
                             BtnExit.Enabled = True
                         End If
-                        Strt_Stop_Tone(0)
+                        Strt_Stop_Tone(Patch.StopTone)
 
-                    ElseIf i = 2 Then
+                    ElseIf i = TestPatch.Completion Then
                         UpDateTherapeutics(W_PersonId)
                         BtnSlct.Enabled = True
                         BtnAdjast.Enabled = True
 
-                        Strt_Stop_Tone(0)
+                        Strt_Stop_Tone(Patch.StopTone)
                         BtnExit.Enabled = True
                     End If
 
@@ -184,7 +184,7 @@ Partial Public Class FrmRentador
 
                     LblWait.Visible = False
                     PrgrsBar.Visible = False
-                    Strt_Stop_Tone(0)
+                    Strt_Stop_Tone(Patch.StopTone)
 
                     BtnStart.Enabled = True
                     BtnTestPatch.Enabled = True
@@ -290,7 +290,7 @@ Partial Public Class FrmRentador
         BtnStopTest.Enabled = False
         BtnExit.Enabled = False
 
-        Strt_Stop_Tone(1)
+        Strt_Stop_Tone(Patch.StartTone)
         LblPatch.Text = RM.GetString("BtnAdjust_0001")
         LblPatch.ForeColor = Color.Green
         LblPatch.Visible = True
@@ -298,7 +298,7 @@ Partial Public Class FrmRentador
         WritePort("GPin on")
         Produce_IAMA()
 
-        Strt_Stop_Tone(0)
+        Strt_Stop_Tone(Patch.StopTone)
         WritePort("GPin off")
 
         LblPatch.Text = ""

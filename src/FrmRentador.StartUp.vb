@@ -404,8 +404,8 @@ Partial Public Class FrmRentador
     End Function
 
     ''' <summary>
-    ''' Case 1 waits for the reply to "TPin on 100" before sending "GPin on", and case 0 for the
-    ''' reply to "TPin off" before sending "GPin off". Other StPatch values send nothing. With no
+    ''' StartTone waits for the reply to "TPin on 100" before sending "GPin on", and StopTone for
+    ''' the reply to "TPin off" before sending "GPin off". Other StPatch values send nothing. With no
     ''' Return, the function gives 0.
     ''' </summary>
     Public Function Strt_Stop_Tone(ByVal StPatch As Integer) As Integer
@@ -420,7 +420,7 @@ Partial Public Class FrmRentador
         My.Application.DoEvents()
 
         Select Case StPatch
-            Case 1
+            Case Patch.StartTone
                 For i As Integer = 0 To 10
                     Sleep(10)
                     My.Application.DoEvents()
@@ -445,7 +445,7 @@ Partial Public Class FrmRentador
 
                 Adj_String = "GPin on"
                 WritePort(Adj_String)
-            Case 0
+            Case Patch.StopTone
                 For i As Integer = 0 To 10 '10
                     Sleep(10)
                     My.Application.DoEvents()

@@ -577,15 +577,15 @@ exit_:
         TrapSQL = CheckDBNull(reader("Therapy"), enumObjectType.StrType)
         conn.Close()
 
-        ' Returns 3 when there is nothing to restore or the record is more than 30 days old, 0
-        ' when stopped by the patch check, 2 when finished.
+        ' Returns Renewal when there is nothing to restore or the record is more than 30 days old,
+        ' UnTouched when stopped by the patch check, Completion when finished.
         If IsNothing(TrapSQL) Or TrapSQL = "N/A" Then
-            Return 3
+            Return TestPatch.Renewal
         End If
 
         FoundDateUpdt = CompDates(DateUpdt)
         If FoundDateUpdt = False Then
-            Return 3
+            Return TestPatch.Renewal
         End If
 
         If Not IsNothing(TrapSQL) Then
@@ -614,7 +614,7 @@ exit_:
                 Next
 
             Else
-                Return 3
+                Return TestPatch.Renewal
             End If
             IdList.Sort()
 
@@ -681,9 +681,9 @@ exit_:
                         ' A check below 300 stops the run and returns 0 with the lists half
                         ' filled; the licence below is read and subtracted only after this first
                         ' pass finishes without stopping.
-                        If Rd_PatchVal() < 300 Then
+                        If Rd_PatchVal() < Patch_Val Then
                             PCnt += 1
-                            Return 0  'To be Patched
+                            Return TestPatch.UnTouched  'To be Patched
                         End If
 
                         PCnt = 0
@@ -712,9 +712,9 @@ exit_:
                 End If
 
                 ' The second pass can still stop here, after the licence has been subtracted.
-                If Rd_PatchVal() < 300 Then
+                If Rd_PatchVal() < Patch_Val Then
                     PCnt += 1
-                    Return 0  'To be Patched
+                    Return TestPatch.UnTouched  'To be Patched
                 End If
                 PCnt = 0
                 WaitSec(1)
@@ -729,10 +729,10 @@ exit_:
         Else
             MsgBox("Error: " & Err.Description)
             conn.Close()
-            Return 4
+            Return TestPatch.Errror
         End If
 
-        Return 2
+        Return TestPatch.Completion
     End Function
 
 

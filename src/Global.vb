@@ -108,7 +108,7 @@ Module [Global]
         StartTone = 1
         StopTone = 0
     End Enum
-    Public Enum TestPacth
+    Public Enum TestPatch
         UnTouched = 0
         Touched = 1
         Completion = 2
