@@ -1,5 +1,5 @@
 ''' <summary>
-''' Identity and sort order rest on FoodId only; Title, GroupId and StWeigth are ignored.
+''' Identity and sort order rest on FoodId only; Title, GroupId and StWeight are ignored.
 ''' </summary>
 Public Class FoodTp
     Implements IEquatable(Of FoodTp), IComparable(Of FoodTp)
@@ -8,7 +8,7 @@ Public Class FoodTp
     Public Property GroupId() As Integer
     Public Property FoodId() As Integer
 
-    Public Property StWeigth() As Integer
+    Public Property StWeight() As Integer
 
 
     Public Overrides Function Equals(obj As Object) As Boolean

@@ -18,7 +18,7 @@ Public Class FrmPerson
     ''' <summary>
     ''' The person last picked in LstPersons. An id of 0 is read as none picked.
     ''' </summary>
-    Dim CarentPerson As PersonType
+    Dim CurrentPerson As PersonType
     Dim CurentName As String
 
     ' Create a resource manager for the language that has currently been set
@@ -354,7 +354,7 @@ Public Class FrmPerson
         Next
     End Function
 
-    Private Function Rd_Foods(ByVal GrpId As Integer, ByVal FooodId As Integer, ByVal Lang As Integer) As FoodType
+    Private Function Rd_Foods(ByVal GrpId As Integer, ByVal FoodId As Integer, ByVal Lang As Integer) As FoodType
 
         Dim SQLconnect As New SQLite.SQLiteConnection(StdDirSqlite)
         Dim SQLiteCommand As New SQLite.SQLiteCommand
@@ -366,18 +366,18 @@ Public Class FrmPerson
 
         ' The ids are set before any database work, so even after an error the caller gets the
         ' group and food ids back with an empty title.
-        Rd_Foods.FoodId = FooodId
+        Rd_Foods.FoodId = FoodId
         Rd_Foods.GroupId = GrpId
-        Rd_Foods.StWeigth = 0
+        Rd_Foods.StWeight = 0
         Rd_Foods.title = ""
 
         Select Case Lang
             Case 1
-                EPILOGH = "SELECT GrkName, StWeight FROM Foods WHERE GrpId=" & GrpId.ToString & " AND FoodId=" & FooodId.ToString
+                EPILOGH = "SELECT GrkName, StWeight FROM Foods WHERE GrpId=" & GrpId.ToString & " AND FoodId=" & FoodId.ToString
             Case 2
-                EPILOGH = "SELECT EngName, StWeight FROM Foods WHERE GrpId=" & GrpId.ToString & " AND FoodId=" & FooodId.ToString
+                EPILOGH = "SELECT EngName, StWeight FROM Foods WHERE GrpId=" & GrpId.ToString & " AND FoodId=" & FoodId.ToString
             Case 3
-                EPILOGH = "SELECT RussName, StWeight FROM Foods WHERE GrpId=" & GrpId.ToString & " AND FoodId=" & FooodId.ToString
+                EPILOGH = "SELECT RussName, StWeight FROM Foods WHERE GrpId=" & GrpId.ToString & " AND FoodId=" & FoodId.ToString
         End Select
 
         Dim objSQLiteDataReader1 As System.Data.SQLite.SQLiteDataReader
@@ -398,14 +398,14 @@ Public Class FrmPerson
                     proson = CheckDBNull(objSQLiteDataReader1.Item("RussName"), enumObjectType.StrType)
             End Select
             ' If the query returns several rows, the last one's name and weight are kept. With
-            ' none, the title stays empty and StWeigth is 0.
+            ' none, the title stays empty and StWeight is 0.
             posotita = CheckDBNull(objSQLiteDataReader1.Item("StWeight"), enumObjectType.StrType)
 
         End While
 
         SQLconnect.Close()
 
-        Rd_Foods.StWeigth = posotita
+        Rd_Foods.StWeight = posotita
         Rd_Foods.title = proson
 
         Exit Function
@@ -430,7 +430,7 @@ ErrorProg:
 
 
         Rd_AllFoods = 0
-        Food.StWeigth = 0
+        Food.StWeight = 0
         Food.title = ""
 
         Select Case Lang
@@ -464,7 +464,7 @@ ErrorProg:
             End Select
             posotita = CheckDBNull(objSQLiteDataReader1.Item("StWeight"), enumObjectType.StrType)
 
-            Food.StWeigth = posotita
+            Food.StWeight = posotita
             Food.title = proson
             If Me.LstFoods.Items.Count = 0 Then
                 Me.LstFoods.Items.Add(Food)
@@ -1003,14 +1003,14 @@ ErrorProg:
             If answer Then
                 InsIndex = False
                 UpDateIndex = False
-                CarentPerson = New PersonType(W_PersonId, W_FName, W_LName)
+                CurrentPerson = New PersonType(W_PersonId, W_FName, W_LName)
             End If
         ElseIf UpDateIndex Then
             ' With no person picked there is nothing to update, so only the buttons are reset.
-            If CarentPerson.id = 0 Then GoTo labeldel
-            answer = UpDatePerson(CarentPerson.id)
+            If CurrentPerson.id = 0 Then GoTo labeldel
+            answer = UpDatePerson(CurrentPerson.id)
             If answer Then
-                searchedid = CarentPerson.id
+                searchedid = CurrentPerson.id
                 ' The refill first selects and loads the top entry, then the loop reselects the
                 ' updated person by id. If that person no longer matches the search, the top entry
                 ' stays selected.
@@ -1066,9 +1066,9 @@ labeldel:
         If apoindex < 0 Then
             Exit Sub
         End If
-        Me.CarentPerson = CType(Me.LstPersons.SelectedItem, PersonType)
+        Me.CurrentPerson = CType(Me.LstPersons.SelectedItem, PersonType)
 
-        W_PersonId = CarentPerson.id
+        W_PersonId = CurrentPerson.id
         If InsIndex = False Then
             Call Load_Form_Persons()
             Me.BtnUpDt.Enabled = False
@@ -1080,19 +1080,19 @@ labeldel:
     Private Sub BtnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDel.Click
         Dim answer As DialogResult
 
-        If CarentPerson.id = 0 Then
+        If CurrentPerson.id = 0 Then
             MessageBox.Show(RM.GetString("P_BtnDel_0001"), RM.GetString("P_Caption_0001"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
             Exit Sub
         End If
 
-        answer = MessageBox.Show(RM.GetString("P_BtnDel_0002") & vbCrLf & " Mr/Mrs " & CarentPerson.LstName, RM.GetString("P_Caption_0001"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        answer = MessageBox.Show(RM.GetString("P_BtnDel_0002") & vbCrLf & " Mr/Mrs " & CurrentPerson.LstName, RM.GetString("P_Caption_0001"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
 
         Me.Cursor = Cursors.WaitCursor
         If answer = DialogResult.Yes Then
-            Call DeletePerson(CarentPerson.id)
+            Call DeletePerson(CurrentPerson.id)
             ' The deleted person is current no more; the refill picks the first one listed, if any.
             W_PersonId = 0
-            CarentPerson = Nothing
+            CurrentPerson = Nothing
             Call Fill_LstPerson(Me.TxtSlct.Text)
             InsIndex = False
             UpDateIndex = False

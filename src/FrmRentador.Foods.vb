@@ -129,7 +129,7 @@ Partial Public Class FrmRentador
 
         FillDiscardListFl = ""
 
-        'Με FoodType --> (FoodId,GroupId, StWeigth, title)
+        'Με FoodType --> (FoodId,GroupId, StWeight, title)
         'Δημιουργία Pool ΤΡΟΦΩΝ προς αποβολή
         MyRecord = 0
         FillDiscardListFl = "SELECT  COUNT(*) AS some_alias FROM StWghtFoods "
@@ -192,7 +192,7 @@ Partial Public Class FrmRentador
                 End Select
                 Food_Item.FoodId = CheckDBNull(MyDataReader.Item("FoodId"), enumObjectType.StrType)
                 Food_Item.GroupId = CheckDBNull(MyDataReader.Item("GrpId"), enumObjectType.StrType)
-                Food_Item.StWeigth = CheckDBNull(MyDataReader.Item("StWeight"), enumObjectType.StrType)
+                Food_Item.StWeight = CheckDBNull(MyDataReader.Item("StWeight"), enumObjectType.StrType)
             End While
 
             MyDataReader.Close()
@@ -371,7 +371,7 @@ Oups2000:
 
 
     'Συνάρτηση Απόδοσης ΤΡΟΦΗΣ από Ομάδα και Κωδικό
-    Private Function Rd_Foods(ByVal GrpId As Integer, ByVal FooodId As Integer, ByVal Lang As Integer) As FoodType
+    Private Function Rd_Foods(ByVal GrpId As Integer, ByVal FoodId As Integer, ByVal Lang As Integer) As FoodType
         Dim conDB As New SQLite.SQLiteConnection(StdDirSqlite)
         Dim cmd As New SQLite.SQLiteCommand
         Dim MyDataReader As SQLite.SQLiteDataReader
@@ -386,9 +386,9 @@ Oups2000:
         tmp_VFS = ""
         SqlReaderStr = ""
         With FoodNameFld
-            .FoodId = FooodId
+            .FoodId = FoodId
             .GroupId = GrpId
-            .StWeigth = 0
+            .StWeight = 0
             .title = ""
         End With
         Select Case Lang
@@ -408,7 +408,7 @@ Oups2000:
         cmd.CommandText = SqlReaderStr
         cmd.Connection = conDB
         cmd.Parameters.AddWithValue("@GrpId", GrpId)
-        cmd.Parameters.AddWithValue("@FoodId", FooodId)
+        cmd.Parameters.AddWithValue("@FoodId", FoodId)
 
         MyDataReader = cmd.ExecuteReader()
 
@@ -425,9 +425,9 @@ Oups2000:
 
         End While
         conDB.Close()
-        ' With no matching row the title stays empty and StWeigth 0; with several, the last
+        ' With no matching row the title stays empty and StWeight 0; with several, the last
         ' row wins.
-        FoodNameFld.StWeigth = tmp_VFC
+        FoodNameFld.StWeight = tmp_VFC
         FoodNameFld.title = tmp_VFS
         Return FoodNameFld
 
@@ -454,7 +454,7 @@ Oups2000:
         With FoodNameFld
             .FoodId = 0
             .GroupId = 0
-            .StWeigth = 0
+            .StWeight = 0
             .title = FoodName
         End With
         Select Case Lang
@@ -481,7 +481,7 @@ Oups2000:
         While MyDataReader.Read()
             FoodNameFld.FoodId = CheckDBNull(MyDataReader.Item("FoodId"), enumObjectType.StrType)
             FoodNameFld.GroupId = CheckDBNull(MyDataReader.Item("GrpId"), enumObjectType.StrType)
-            FoodNameFld.StWeigth = CheckDBNull(MyDataReader.Item("StWeight"), enumObjectType.StrType)
+            FoodNameFld.StWeight = CheckDBNull(MyDataReader.Item("StWeight"), enumObjectType.StrType)
 
         End While
         conDB.Close()

@@ -176,13 +176,13 @@ Module [Global]
     Public Structure FoodType
         Public GroupId As Integer
         Public FoodId As Integer
-        Public StWeigth As Integer
+        Public StWeight As Integer
         Public title As String
 
-        Public Sub New(ByVal _GroupId As Integer, ByVal _FoodId As Integer, ByVal _StWeigth As Integer, ByVal _title As String)
+        Public Sub New(ByVal _GroupId As Integer, ByVal _FoodId As Integer, ByVal _StWeight As Integer, ByVal _title As String)
             Me.GroupId = _GroupId
             Me.FoodId = _FoodId
-            Me.StWeigth = _StWeigth
+            Me.StWeight = _StWeight
             Me.title = _title
             If Me.title = "" Then Me.title = "N/A"
         End Sub
@@ -199,8 +199,8 @@ Module [Global]
             Return Me.FoodId
         End Function
 
-        Public Function GetStWeigth() As Integer
-            Return Me.StWeigth
+        Public Function GetStWeight() As Integer
+            Return Me.StWeight
         End Function
 
     End Structure
