@@ -19,11 +19,9 @@ Public Class frmMarkZeus
 
         Me.MaximizeBox = False
 
-        Dim W_Counter As Integer = 0
         ' The count includes this process, so only a value above one means another copy is already
         ' running.
-        W_Counter = CheckInstanceOfApp()
-        If W_Counter > 1 Then
+        If CheckInstanceOfApp() > 1 Then
             Application.Exit()
             Me.Close()
         End If
@@ -89,8 +87,7 @@ Public Class frmMarkZeus
         W_Ans = MsgBox(W_Msg, MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.YesNo, "Βάσεις Δεδομένων της Εφαρμογής")
         openFileDialog1.FileName = "Εφαρμογή.db3"
         If openFileDialog1.ShowDialog() = DialogResult.OK Then
-            Dim tempVariable = openFileDialog1.FileName
-            WStr = tempVariable
+            WStr = openFileDialog1.FileName
         End If
         OpenDBFile = WStr
     End Function
@@ -330,9 +327,7 @@ ErrorHandler:
     End Function
 
     Public Function GetUsr() As String
-        Dim usr As String
-        usr = System.Environment.UserName  'User Name of the Windows Session
-        Return usr
+        Return System.Environment.UserName  'User Name of the Windows Session
     End Function
 
     Public Function ValidateEmail(ByVal email As String) As Boolean

@@ -873,11 +873,9 @@ ErrorProg:
             Exit Sub
         End If
 
-        Dim j As Integer
         Dim answer As DialogResult
 
-        j = CheckFields()
-        If j > 0 Then
+        If CheckFields() > 0 Then
             answer = MessageBox.Show(RM.GetString("P_BtnExit_0002"), RM.GetString("P_Caption_0001"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
             If answer = DialogResult.No Then
                 Exit Sub

@@ -18,8 +18,6 @@ Partial Public Class FrmRentador
         Dim AllValues() As String = New String(0 To 4) {}
         Dim NofParams As Integer = 0
         Dim ConfigFname As String
-        Dim Tempstr1 As String
-        Dim Tempstr2 As String
 
         ConfigFname = Application.StartupPath + "\Application.cfg"
 
@@ -31,13 +29,11 @@ Partial Public Class FrmRentador
 
             'Reading Value1=###; where ### values read (outside values) 
             line = TxtFileRead.ReadLine
-            Tempstr1 = line
 
             ' Reading stops at the first empty line or at end of file, since ReadLine returns
             ' Nothing there and Nothing compares equal to "" in Visual Basic.
             While line <> ""
                 'Reading Value2=###;
-                Tempstr2 = line
                 ' Split cuts at every "=", so only the text between the first and second "="
                 ' becomes the value. A line without "=" matches no key.
                 AllValues = Split(line, "=")
@@ -86,12 +82,10 @@ Partial Public Class FrmRentador
         Dim MyListCntr, LastVal As Integer
         Dim List_Item As FoodType
         Dim Food_Item As FoodType
-        Dim tmp_List_Item As FoodType
         Dim FoodListArr As New List(Of FoodType)
         Dim GroupReadArr As New List(Of Integer)
         Dim ReadFoodArr As New List(Of Integer)
         Dim SameFoodArr As New List(Of String)
-        Dim Used_Listbox As ListBox
         Dim W_Listbox As New ListBox
         Dim TotRecs As Integer
         Dim hh As Integer
@@ -234,12 +228,9 @@ Partial Public Class FrmRentador
             LstFoods.Items.Clear()
             TxtCnt.Text = CStr(0)
 
-            tmp_List_Item = DirectCast(LstGroups.SelectedItem, FoodType)
-            List_Item = tmp_List_Item
+            List_Item = DirectCast(LstGroups.SelectedItem, FoodType)
 
             LastVal = Count_Group(List_Item.GroupId)
-
-            Used_Listbox = Me.LstFoods
 
             ' Foods of a group are read by FoodId from 1 up to the group's row count minus
             ' one, which holds only while FoodIds run from 0 without gaps. Example: a group
@@ -249,7 +240,7 @@ Partial Public Class FrmRentador
                 Food_Item = Rd_Foods(List_Item.GroupId, k, Lang)
 
                 Wait_dSec(1)
-                Used_Listbox.Items.Add(Food_Item)
+                LstFoods.Items.Add(Food_Item)
 
             Next
             TxtCnt.Text = (LastVal - 1).ToString
@@ -257,7 +248,7 @@ Partial Public Class FrmRentador
 
             'Δημιουργία Λίστας Αποβολής με το ΤΕΛΟΣ
             'Παράλληλη Δημιουργεία του LstDiscard
-            'Απο το Used_Listbox --> Παίρνεις εντολή: item(index),
+            'Απο το LstFoods --> Παίρνεις εντολή: item(index),
             'item(index).title Items.item(index), Items.remove(index)
             'item(index).FoodId
 
@@ -605,21 +596,17 @@ Oups2000:
     Private Function TestDBfile(ByVal dbname As String) As Boolean
 
         On Error GoTo Oups2005
-        Dim myReply As Integer
         Dim conDB As New SQLite.SQLiteConnection(StdDirSqlite)
         Dim cmd As New SQLite.SQLiteCommand
         Dim MyDataReader As SQLite.SQLiteDataReader
         Dim SqlReaderStr As String
-        Dim tmp_str As String
 
         ' Only this overload checks for the file before opening.
         If Not System.IO.File.Exists(dbname) Then
-            myReply = MessageBox.Show(RM.GetString("TestDBFl_0001a") + dbname + RM.GetString("TestDBFl_0001b"), _
+            MessageBox.Show(RM.GetString("TestDBFl_0001a") + dbname + RM.GetString("TestDBFl_0001b"), _
                         RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End If
-
-        tmp_str = ""
 
         SqlReaderStr = "SELECT name FROM sqlite_master WHERE type='table'" + _
                         " AND name='AppTbl'"
@@ -633,7 +620,7 @@ Oups2000:
             Return True
 
         Else
-            myReply = MessageBox.Show(RM.GetString("TestDBFl_0002"), _
+            MessageBox.Show(RM.GetString("TestDBFl_0002"), _
                                         RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             conDB.Close()
             Return False
@@ -709,14 +696,10 @@ Oups2005:
     Private Function TestDBfile() As Boolean
 
         On Error GoTo Oups2005
-        Dim myReply As Integer
         Dim conDB As New SQLite.SQLiteConnection(StdDirSqlite)
         Dim cmd As New SQLite.SQLiteCommand
         Dim MyDataReader As SQLite.SQLiteDataReader
         Dim SqlReaderStr As String
-        Dim tmp_str As String
-
-        tmp_str = ""
 
         SqlReaderStr = "SELECT name FROM sqlite_master WHERE type='table'" + _
                         " AND name='AppTbl'"
@@ -731,7 +714,7 @@ Oups2005:
             'Σημείωση: Εδώ δεν αποτελεί λάθος των ΕΙΔΩΝ
             'Without AppTbl the query has no row, and the file is refused below.
         Else
-            myReply = MessageBox.Show(RM.GetString("TestDBFl_0002"), _
+            MessageBox.Show(RM.GetString("TestDBFl_0002"), _
                                         RM.GetString("D_caption0001"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             conDB.Close()
             Return False

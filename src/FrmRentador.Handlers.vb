@@ -61,9 +61,7 @@ Partial Public Class FrmRentador
             ' entry 11 sends 100 again.
             Red_Val = Red_Val + 100
             If Red_Val > 1000 Then Red_Val = 100
-            Dim Red_LED As String = Red_Val.ToString
-            Dim Tone As String = "TPin on " & Red_LED
-            WritePort(Tone)
+            WritePort("TPin on " & Red_Val)
             While Ready2Tnsmt = False
                 Application.DoEvents()
             End While
@@ -267,8 +265,7 @@ Partial Public Class FrmRentador
     Public Function WaitSec(Sec As Integer) As Integer
         ' Sleeps in 100 ms slices and pumps messages between them, so the UI stays live. For
         ' example, 2 s is 20 slices. Zero or a negative value returns at once.
-        Dim Tup As Integer = Sec * 10
-        For i As Integer = 1 To Tup
+        For i As Integer = 1 To Sec * 10
             Application.DoEvents()
             Sleep(100)
         Next
@@ -438,7 +435,6 @@ ErrorHandling:
     End Function
 
     Public Function OFF_PinGRY() As Boolean
-        Dim CMD_LED As String
 
         ' Eleven 10 ms pauses, about 110 ms, come before each of the green, red and yellow off
         ' commands.
@@ -448,8 +444,7 @@ ErrorHandling:
             Application.DoEvents()
         Next
 
-        CMD_LED = "GPin off"
-        WritePort(CMD_LED)
+        WritePort("GPin off")
 
         While Ready2Tnsmt = False
             Application.DoEvents()
@@ -460,8 +455,7 @@ ErrorHandling:
             Application.DoEvents()
         Next
 
-        CMD_LED = "RPin off"
-        WritePort(CMD_LED)
+        WritePort("RPin off")
 
         While Ready2Tnsmt = False
             Application.DoEvents()
@@ -472,8 +466,7 @@ ErrorHandling:
             Application.DoEvents()
         Next
 
-        CMD_LED = "YPin off"
-        WritePort(CMD_LED)
+        WritePort("YPin off")
 
         While Ready2Tnsmt = False
             Application.DoEvents()

@@ -11,7 +11,6 @@ Partial Public Class FrmRentador
 
 
     Private Sub BtnStart_Click(sender As Object, e As EventArgs) Handles BtnStart.Click
-        Dim res As Boolean
         Dim i As Integer
 
         LstGroups.Items.Clear()
@@ -34,9 +33,8 @@ Partial Public Class FrmRentador
 
         BtnExit.Enabled = False
 
-        res = TestConnected()
         ' TestConnected has told the user of a failed write and closed the program.
-        If res = False Then
+        If Not TestConnected() Then
             Me.Close()
             Application.Exit()
         Else
@@ -352,9 +350,7 @@ Partial Public Class FrmRentador
             Exit Sub
         End If
 
-        Dim i As Boolean
-        i = ReadTherapy("")
-        If i Then
+        If ReadTherapy("") Then
             BtnAdjast.Enabled = True
             BtnStart.Enabled = False
         End If

@@ -208,10 +208,8 @@ Partial Public Class FrmRentador
     Private Sub mySPort_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs)
 
         UpdateFormDelegate1 = New UpdateFormDelegate(AddressOf UpdateDisplay)
-        Dim str As String
-        str = mySPort.ReadLine 'ReadLine is blocking,
+        RdString = mySPort.ReadLine.Trim 'ReadLine is blocking,
         ' 'so we can only call if we know there will be something to read ...
-        RdString = str.Trim
         Me.Invoke(UpdateFormDelegate1)
     End Sub
 
@@ -221,49 +219,46 @@ Partial Public Class FrmRentador
     ''' matched or not, so any reply releases the waiting loops.
     ''' </summary>
     Private Sub UpdateDisplay()
-        Dim SomeText As String
-        SomeText = RdString ' 'Update your control here
-
-        If SomeText = "RED -> Online" Then
+        If RdString = "RED -> Online" Then
             LblR.BackColor = System.Drawing.Color.Red
             LblR.Text = "ON"
             LblG.Visible = True
             OrganON = 1
             '1st case > code ...
         Else
-            If SomeText = "RED -> Offline" Then
+            If RdString = "RED -> Offline" Then
                 LblR.BackColor = System.Drawing.Color.LightGray
                 LblR.Text = "OFF"
                 LblG.Visible = False
                 '2nd case > code ...
                 OrganON = 0
             Else
-                If SomeText = "GREEN -> Online" Then
+                If RdString = "GREEN -> Online" Then
                     LblG.BackColor = System.Drawing.Color.LimeGreen
                     LblG.Text = "Working"
                 Else
-                    If SomeText = "GREEN -> Offline" Then
+                    If RdString = "GREEN -> Offline" Then
                         LblG.BackColor = System.Drawing.Color.Gold
                         LblG.Text = "Ready"
                         '3d  case > code ...
                     Else
-                        If SomeText = "YELLOW -> Online" Then
+                        If RdString = "YELLOW -> Online" Then
                             LblY.BackColor = System.Drawing.Color.Yellow
                             '4th case> code ...
                         Else
-                            If SomeText = "YELLOW -> Offline" Then
+                            If RdString = "YELLOW -> Offline" Then
                                 LblY.BackColor = System.Drawing.Color.LightGray
                                 '5th  case > code ...
                             Else
-                                If SomeText = "JALROLIA01" Then
+                                If RdString = "JALROLIA01" Then
                                     MyNameIs = "JALROLIA01"
                                     '5th case > code ...
                                 Else
-                                    If SomeText = "JALROLIA31" Then
+                                    If RdString = "JALROLIA31" Then
                                         MyNameIs = "JALROLIA31"
                                         '5th case > code ...
                                     Else
-                                        If SomeText = "JALROLIA_41" Then
+                                        If RdString = "JALROLIA_41" Then
                                             MyNameIs = "JALROLIA_41"
                                             '5th case > code ...
                                         Else
@@ -409,7 +404,6 @@ Partial Public Class FrmRentador
     ''' Return, the function gives 0.
     ''' </summary>
     Public Function Strt_Stop_Tone(ByVal StPatch As Integer) As Integer
-        Dim Adj_String As String
         While Not Ready2Tnsmt
             My.Application.DoEvents()
 
@@ -429,9 +423,8 @@ Partial Public Class FrmRentador
 
                 Dim Gain As String
                 Gain = "100" '100 is the miximum gain in jalrolia driver ...
-                Adj_String = "TPin on " & Gain
 
-                WritePort(Adj_String)
+                WritePort("TPin on " & Gain)
 
                 While Not Ready2Tnsmt
                     My.Application.DoEvents()
@@ -443,16 +436,14 @@ Partial Public Class FrmRentador
                     My.Application.DoEvents()
                 Next
 
-                Adj_String = "GPin on"
-                WritePort(Adj_String)
+                WritePort("GPin on")
             Case Patch.StopTone
                 For i As Integer = 0 To 10 '10
                     Sleep(10)
                     My.Application.DoEvents()
                 Next
                 Ready2Tnsmt = False
-                Adj_String = "TPin off"
-                WritePort(Adj_String)
+                WritePort("TPin off")
 
                 While Not Ready2Tnsmt
                     My.Application.DoEvents()
@@ -464,8 +455,7 @@ Partial Public Class FrmRentador
                     My.Application.DoEvents()
                 Next
 
-                Adj_String = "GPin off"
-                WritePort(Adj_String)
+                WritePort("GPin off")
         End Select
         While Not Ready2Tnsmt
             My.Application.DoEvents()
@@ -482,8 +472,7 @@ Partial Public Class FrmRentador
             My.Application.DoEvents()
         Next
         Ready2Tnsmt = False
-        Dim Str2Tnsmt As String = "Patch Val"
-        WritePort(Str2Tnsmt)
+        WritePort("Patch Val")
         While Not Ready2Tnsmt
             My.Application.DoEvents()
 

@@ -149,8 +149,7 @@ err_:
         Me.BtnSlct.Enabled = False
         Me.BtnStart.Enabled = False
 
-        Dim Rtrn2 As Integer = ChkInputFields()
-        If Rtrn2 > 0 Then
+        If ChkInputFields() > 0 Then
             MessageBox.Show(RM.GetString("BtnSlct_0001"), RM.GetString("D_caption0001"), _
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Me.BtnSlct.Enabled = True
@@ -201,7 +200,6 @@ err_:
 
         Dim AllTxt As String
         Dim LbLst As New ListBox
-        Dim Str1 As String
 
         Dim LastDir As String = Application.StartupPath & "\Therapy"
         Dim DateNName As String = Today
@@ -235,8 +233,7 @@ err_:
 
         If saveFileDialog1.ShowDialog() = DialogResult.OK Then
 
-            Dim FlNAme As String = saveFileDialog1.FileName
-            StrFl = FlNAme
+            StrFl = saveFileDialog1.FileName
             Dim tw As StreamWriter = New StreamWriter(StrFl)
 
             ' ReadTherapy expects exactly this layout: the type line, a blank line, then "n. name"
@@ -255,8 +252,7 @@ err_:
 
             '----------------------------------------------------------
             For i = 0 To LbLst.Items.Count - 1
-                Str1 = (i + 1).ToString & ". " & LbLst.Items.Item(i)
-                tw.WriteLine(Str1)
+                tw.WriteLine((i + 1).ToString & ". " & LbLst.Items.Item(i))
             Next i
             tw.Close()
         End If
@@ -276,7 +272,7 @@ err_:
 
         Dim openFileDialog1 As New OpenFileDialog()
         Dim StrFlToOpen As String = ""
-        Dim ContinueAnswer As String = MsgBox(RM.GetString("D_Load_0006"), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "RENTADOR")
+        MsgBox(RM.GetString("D_Load_0006"), MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "RENTADOR")
         Dim LastDir As String = My.Settings.LastDir
         If String.IsNullOrEmpty(LastDir) Then
             LastDir = Application.StartupPath
@@ -291,8 +287,7 @@ err_:
 
         If openFileDialog1.ShowDialog() = DialogResult.OK Then
 
-            Dim FlNAme As String = openFileDialog1.FileName
-            StrFlToOpen = FlNAme
+            StrFlToOpen = openFileDialog1.FileName
         End If
 
         ' The chosen path must contain both names; a cancelled dialog leaves it empty, which fails
@@ -306,7 +301,6 @@ err_:
 
         If File.Exists(StrFlToOpen) Then
             Dim TextLine As String
-            Dim Var1 As String
 
             Dim st As StreamReader = New StreamReader(StrFlToOpen)
             Dim dInfo As New System.IO.FileInfo(StrFlToOpen)
@@ -329,7 +323,6 @@ err_:
             ' the first entry.
             TextLine = st.ReadLine()
             TextLine = st.ReadLine()
-            Var1 = TextLine
             ' Stops at the first blank line or at end of file, because ReadLine returns Nothing
             ' there and Nothing equals "" in Visual Basic.
             While TextLine <> ""
@@ -489,7 +482,7 @@ err_:
     End Function
 
     Function UpDateTherapeutics(ByVal PersonId As Integer) As Boolean
-        Dim Str1 As New RichTextBox
+        Dim Str1 As String = ""
         Dim Conn As New SQLiteConnection(StdDirSqlite)
         Dim Comm As New SQLiteCommand
         Dim NowDate As Date = Date.Today
@@ -497,14 +490,12 @@ err_:
         Dim UpDateStr As Boolean = False
         ' Written as yyyy-MM-dd because CompDates compares this value as text.
         Dim DateLastUpDate As String = NowDate.ToString("yyyy-MM-dd")
-        Dim Str2 As String = ""
         Dim sSQL As String
-        Str1.Text = ""
 
         For i As Integer = 0 To Me.LstDiscard.Items.Count - 1
             ' Entries are joined as "_A_B", always with a leading "_"; Load_Therapeutics splits on
             ' "_" and skips empty parts, so a food name holding "_" comes back as two names.
-            Str1.Text = Str1.Text & "_" & Me.LstDiscard.Items(i)
+            Str1 = Str1 & "_" & Me.LstDiscard.Items(i)
         Next
 
         sSQL = "UPDATE PData SET "
@@ -516,7 +507,7 @@ err_:
         Comm.Connection = Conn
         Comm.CommandText = sSQL
         Comm.Parameters.AddWithValue("@DateUpdt", DateLastUpDate)
-        Comm.Parameters.AddWithValue("@Therapy", Str1.Text)
+        Comm.Parameters.AddWithValue("@Therapy", Str1)
         Comm.Parameters.AddWithValue("@PDid", PersonId)
         Comm.ExecuteNonQuery()
 

@@ -110,12 +110,11 @@ Public Class WebBridge
 
     Private Function SendData(ByRef req As WebRequest, ByVal data() As Byte) As Boolean
 
-        Dim byteData() As Byte = data
         ' ContentLength has to be set before GetRequestStream is called.
-        req.ContentLength = byteData.Length
+        req.ContentLength = data.Length
         Try
             Dim requestStream As Stream = req.GetRequestStream()
-            requestStream.Write(byteData, 0, byteData.Length)
+            requestStream.Write(data, 0, data.Length)
             requestStream.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Send Data", MessageBoxButtons.OK)
