@@ -1238,7 +1238,7 @@ labeldel:
 
         ' The leading entry for all foods carries GroupId 1, and listed groups start at 10, so any
         ' id below 10 loads the whole catalogue instead.
-        If trofi.GroupId < 1 + 9 Then
+        If trofi.GroupId < 10 Then
             Me.TxtFdCnt.Text = Rd_AllFoods(W_Lang).ToString
             Exit Sub
         End If

@@ -18,14 +18,12 @@ Partial Public Class FrmRentador
                               ByVal e As System.EventArgs) Handles BtnExit.Click
 
         ' Exit the program.
-        Dim msg As Integer
-        ' The DialogResult is cast to Integer and compared with vbNo; this works because
-        ' DialogResult.No and vbNo share the same value.
-        msg = CType(MessageBox.Show(RM.GetString("D_End"), "RENTADOR", _
-                                    MessageBoxButtons.YesNo, _
-                                    MessageBoxIcon.Question), Integer)
+        Dim msg As DialogResult
+        msg = MessageBox.Show(RM.GetString("D_End"), "RENTADOR", _
+                              MessageBoxButtons.YesNo, _
+                              MessageBoxIcon.Question)
         ' Only a No answer cancels the exit; every other result runs the shutdown steps below.
-        If msg = vbNo Then
+        If msg = DialogResult.No Then
         Else
             ' The shutdown order matters: stop the tone and detach the port handler before the
             ' pins are switched off and the form closes.

@@ -226,7 +226,7 @@ Partial Public Class FrmRentador
             MyListCntr = GroupReadArr(i) - 10
             LstGroups.SelectedIndex = MyListCntr
             LstFoods.Items.Clear()
-            TxtCnt.Text = CStr(0)
+            TxtCnt.Text = "0"
 
             List_Item = DirectCast(LstGroups.SelectedItem, FoodType)
 

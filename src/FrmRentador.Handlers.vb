@@ -65,7 +65,7 @@ Partial Public Class FrmRentador
             While Ready2Tnsmt = False
                 Application.DoEvents()
             End While
-            Sentence = CStr(LstDiscard.Items(i) & "  ***** **")
+            Sentence = LstDiscard.Items(i) & "  ***** **"
             ' Remove and re-insert at the same index so the marked text keeps its place in the
             ' list.
             LstDiscard.Items.RemoveAt(i)

@@ -542,9 +542,9 @@ Partial Public Class FrmRentador
                 If Not CommPortSetup(UsePort) Then
                     Continue For
                 End If
-                ' CBool turns any nonzero WritePort result into True. The device then gets 2
-                ' seconds before ReadPort is checked.
-                If CBool(WritePort("YPin on")) Then 'Port can be open, but not talking ...
+                ' A nonzero WritePort result is True. The device then gets 2 seconds before
+                ' ReadPort is checked.
+                If WritePort("YPin on") Then 'Port can be open, but not talking ...
                     My.Application.DoEvents()
                     System.Threading.Thread.Sleep(2000)
                     My.Application.DoEvents()

@@ -135,10 +135,10 @@ Public Class WebBridge
             ' An error whose message contains "500" shows no dialog. Both paths return the
             ' text "False".
             If (ex.Message.Contains("500")) Then
-                Return CStr(False)
+                Return "False"
             Else
                 MessageBox.Show(ex.Message, "Send Data", MessageBoxButtons.OK)
-                Return CStr(False)
+                Return "False"
             End If
         End Try
     End Function
