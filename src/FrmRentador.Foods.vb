@@ -88,7 +88,7 @@ Partial Public Class FrmRentador
         Dim SameFoodArr As New List(Of String)
         Dim W_Listbox As New ListBox
         Dim TotRecs As Integer
-        Dim hh As Integer
+        Dim CurrentCount As Integer
 
         'Εντοποίηση Λάθους- Σταμάτημα Αρχικής Διαδικασίας
         On Error GoTo Oups2000
@@ -107,8 +107,8 @@ Partial Public Class FrmRentador
         End If
         'Max Ανάγνωση μέγιστου αριθμού ΤΡΟΦΩΝ προς αποβολή
         PrgrsBar.Maximum = 2 * MaxRec
-        hh = 1
-        PrgrsBar.Value = hh
+        CurrentCount = 1
+        PrgrsBar.Value = CurrentCount
 
 
         If TotRecs < MaxRec Then
@@ -266,11 +266,11 @@ Partial Public Class FrmRentador
                     ' W_Listbox is sorted, so the second pass shows the names alphabetically,
                     ' not in group order.
                     W_Listbox.Items.Add(Food_Item.title)
-                    hh += 1
-                    ' hh grows once per food in each pass, so it can run past the Maximum set
-                    ' above; this check keeps Value within it.
-                    If (PrgrsBar.Maximum >= hh) Then
-                        PrgrsBar.Value = hh
+                    CurrentCount += 1
+                    ' CurrentCount grows once per food in each pass, so it can run past the Maximum
+                    ' set above; this check keeps Value within it.
+                    If (PrgrsBar.Maximum >= CurrentCount) Then
+                        PrgrsBar.Value = CurrentCount
                     End If
                     ' The number is the count collected so far across all groups, since
                     ' W_Listbox is not cleared between groups. The names stay hidden until the
@@ -325,9 +325,9 @@ Partial Public Class FrmRentador
         For i = 0 To (W_Listbox.Items.Count - 1)
             LastId = W_Listbox.Items.Item(i)
 
-            hh += 1
-            If (PrgrsBar.Maximum >= hh) Then
-                PrgrsBar.Value = hh
+            CurrentCount += 1
+            If (PrgrsBar.Maximum >= CurrentCount) Then
+                PrgrsBar.Value = CurrentCount
             End If
 
             If Rd_PatchVal() < Patch_Val Then

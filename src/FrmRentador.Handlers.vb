@@ -163,22 +163,22 @@ Partial Public Class FrmRentador
 
     Private Sub LstGroups_DoubleClick(sender As Object, e As EventArgs) Handles LstGroups.DoubleClick
         Dim curGr As FoodType
-        Dim TempInt As Integer
+        Dim Total As Integer
 
         LstFoods.Items.Clear()
         TxtCnt.Text = 0
 
         curGr = LstGroups.SelectedItem
-        TempInt = Count_Group(curGr.GroupId)
+        Total = Count_Group(curGr.GroupId)
 
-        Dim kati As FoodType
-        ' Foods are read from index 1. TempInt - 1 is the number listed, so a count of 0 or 1
+        Dim CurFood As FoodType
+        ' Foods are read from index 1. Total - 1 is the number listed, so a count of 0 or 1
         ' lists nothing.
-        For i = 1 To TempInt - 1
-            kati = Rd_Foods(curGr.GroupId, i, Lang)
-            LstFoods.Items.Add(kati)
+        For i = 1 To Total - 1
+            CurFood = Rd_Foods(curGr.GroupId, i, Lang)
+            LstFoods.Items.Add(CurFood)
         Next
-        TxtCnt.Text = (TempInt - 1).ToString
+        TxtCnt.Text = (Total - 1).ToString
     End Sub
 
     Private Sub LstFoods_DoubleClick(sender As Object, e As EventArgs) Handles LstFoods.DoubleClick

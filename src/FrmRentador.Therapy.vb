@@ -543,7 +543,7 @@ exit_:
         Dim Gp As Integer
         Dim GrpIdx As Integer
         Dim i As Integer
-        Dim cmdA As Integer
+        Dim CurrentCount As Integer
 
         Dim reader As SQLiteDataReader
         Dim sSQL As String
@@ -654,11 +654,11 @@ exit_:
                     If FirstAlergen.GroupId = (GrpIdx + 10) Then 'A Group to treat
                         LstBox.Items.Add(FirstAlergen.title) 'Alpha ordered list of Allergen foods of the Group
 
-                        cmdA = cmdA + 1
+                        CurrentCount = CurrentCount + 1
                         ' Value may not exceed Maximum, so advances past it are skipped rather
                         ' than assigned.
-                        If Me.PrgrsBar.Maximum >= cmdA Then
-                            Me.PrgrsBar.Value = cmdA
+                        If Me.PrgrsBar.Maximum >= CurrentCount Then
+                            Me.PrgrsBar.Value = CurrentCount
                         End If
 
                         Me.LstDiscard.Items.Add(LstBox.Items.Count.ToString & ".  ________")
@@ -697,9 +697,9 @@ exit_:
 
             For i = 0 To LstBox.Items.Count - 1
                 Dim AllergItm As String = LstBox.Items.Item(i)
-                cmdA = cmdA + 1
-                If Me.PrgrsBar.Maximum >= cmdA Then
-                    Me.PrgrsBar.Value = cmdA
+                CurrentCount = CurrentCount + 1
+                If Me.PrgrsBar.Maximum >= CurrentCount Then
+                    Me.PrgrsBar.Value = CurrentCount
                 End If
 
                 ' The second pass can still stop here, after the licence has been subtracted.
