@@ -10,7 +10,6 @@ Imports Microsoft.VisualBasic
 
 
 Partial Public Class FrmRentador
-    Inherits System.Windows.Forms.Form
 
 #Region "Exit the Program"
 

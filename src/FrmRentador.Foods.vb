@@ -8,7 +8,6 @@ Imports System.Text.RegularExpressions
 Imports Microsoft.Win32
 
 Partial Public Class FrmRentador
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Reads WebSite and PreFix, as Key=Value lines, from Application.cfg beside the executable

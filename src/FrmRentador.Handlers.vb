@@ -1,7 +1,6 @@
 Imports System.IO.Ports
 
 Partial Public Class FrmRentador
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Runs the avoid-list through the device one entry at a time: a first pass marks and signals

@@ -5,7 +5,6 @@ Imports System.Management
 Imports System.Net.Sockets
 
 Partial Public Class FrmRentador
-    Inherits System.Windows.Forms.Form
 
     Private Delegate Sub UpdateFormDelegate()
 

@@ -4,7 +4,6 @@ Imports System.Globalization
 Imports System.Threading
 
 Partial Public Class FrmRentador
-    Inherits System.Windows.Forms.Form
 
     Private Sub FrmRentador_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 

@@ -4,7 +4,6 @@ Imports System.Text
 Imports Microsoft.VisualBasic.ControlChars
 
 Partial Public Class FrmRentador
-    Inherits System.Windows.Forms.Form
 
 #Region " Aplication"
     Private Function Rd_AppTbl() As Integer 'Function to read the application table
