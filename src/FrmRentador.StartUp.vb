@@ -692,7 +692,7 @@ Partial Public Class FrmRentador
     ''' </summary>
     Public Function Wrt_StWghtFoods() As Integer
 
-        Dim TestItems As Integer 'This is just for testing 
+        Dim NofRecs As Integer
 
         Dim Fname2Lst As String
         Dim FId, FGrpId As Integer
@@ -709,7 +709,7 @@ Partial Public Class FrmRentador
         ' rows inserted so far, and the function returns 0 after the message.
         On Error GoTo ErrH
 
-        TestItems = 0
+        NofRecs = 0
 
         SqlTxt = "DELETE FROM StWghtFoods"
         connection.Open()
@@ -748,16 +748,16 @@ Partial Public Class FrmRentador
                 cmd2delStwghtFoods.Parameters.AddWithValue("@RussName", RusName)
                 cmd2delStwghtFoods.ExecuteNonQuery()
 
-                'The below is just for numbering the list ...
-                TestItems += 1
+                'Counts the rows written ...
+                NofRecs += 1
 
             Next
         End While
-        TxtCnt.Text = CStr(TestItems)
+        TxtCnt.Text = CStr(NofRecs)
 
         rScalarValue.Close()
         connection.Close()
-        Return TestItems
+        Return NofRecs
 
 ErrH:
         MsgBox("Error: " & Err.Description)
