@@ -18,6 +18,8 @@ Public Class WindowTests
                 Main.BtnExit.PerformClick()
                 Assert.True(Main.IsDisposed)
                 Assert.Equal({Text("D_End"), Text("D_End")}, Shown)
+                ' The device stand-in logs the last command a moment after the window has closed.
+                Until(Function() File.ReadAllLines(DeviceLog).Skip(Before).Any(Function(Line) Line.StartsWith("< YPin off")), 10)
                 Dim Talk As String = String.Join(vbLf, File.ReadAllLines(DeviceLog).Skip(Before))
                 Dim Order As Integer() = {"TPin off", "GPin off", "RPin off", "YPin off"}.Select(Function(Command) Talk.LastIndexOf("< " & Command)).ToArray()
                 Assert.True(Order(0) >= 0 AndAlso Order.Zip(Order.Skip(1), Function(First, Second) First < Second).All(Function(InOrder) InOrder), Talk)
