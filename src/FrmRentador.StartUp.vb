@@ -223,13 +223,11 @@ Partial Public Class FrmRentador
             LblR.Text = "ON"
             LblG.Visible = True
             OrganON = 1
-            '1st case > code ...
         Else
             If RdString = "RED -> Offline" Then
                 LblR.BackColor = System.Drawing.Color.LightGray
                 LblR.Text = "OFF"
                 LblG.Visible = False
-                '2nd case > code ...
                 OrganON = 0
             Else
                 If RdString = "GREEN -> Online" Then
@@ -239,29 +237,22 @@ Partial Public Class FrmRentador
                     If RdString = "GREEN -> Offline" Then
                         LblG.BackColor = System.Drawing.Color.Gold
                         LblG.Text = "Ready"
-                        '3d  case > code ...
                     Else
                         If RdString = "YELLOW -> Online" Then
                             LblY.BackColor = System.Drawing.Color.Yellow
-                            '4th case> code ...
                         Else
                             If RdString = "YELLOW -> Offline" Then
                                 LblY.BackColor = System.Drawing.Color.LightGray
-                                '5th  case > code ...
                             Else
                                 If RdString = "JALROLIA01" Then
                                     MyNameIs = "JALROLIA01"
-                                    '5th case > code ...
                                 Else
                                     If RdString = "JALROLIA31" Then
                                         MyNameIs = "JALROLIA31"
-                                        '5th case > code ...
                                     Else
                                         If RdString = "JALROLIA_41" Then
                                             MyNameIs = "JALROLIA_41"
-                                            '5th case > code ...
                                         Else
-                                            'Default case > code ...
                                         End If
                                     End If
                                 End If
